@@ -20,7 +20,7 @@ Public Module UserCode
             ' filter string.
             Dim dr As Foxtable.DataRow = GlobalProperties.DataTables("模板明细").Find("货品编码 = '" & Replace(e.NewValue & "", "'", "''") & "'", "", 0)
             If dr IsNot Nothing Then
-                e.Cancel = False
+                e.Cancel = True
                 MessageBox.Show("货品编码有重复值!" & e.NewValue)
                 GlobalProperties.Tables("模板明细").Position = GlobalProperties.Tables("模板明细").Rows.Count - 1
                 GlobalProperties.Tables("模板明细").Current("货品编码") = ""
