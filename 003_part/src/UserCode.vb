@@ -403,6 +403,7 @@ Partial Public Module UserCode
 
         If e.Node.Name = "加载全部记录" Then
             Dim tr As WinForm.TreeView = e.Form.Controls("TreeView1")
+            tr.Nodes.Clear()
             Dim index1 As Integer = 0
             Dim index2 As Integer = 0
             Dim tn1 As WinForm.TreeNode = tr.Nodes.Add("工件", "工件")
@@ -415,8 +416,8 @@ Partial Public Module UserCode
                     tn1.Nodes.Add(dr("工序") & "|" & dr("工件") & "|" & dr("工价"))
                 Next
                 index1 = index1 + 1
-                ' The child index assumes the 工件 root is tr.Nodes(0). Likewise the 工序 root is
-                ' assumed to be tr.Nodes(1).
+                ' The tree was cleared first, so the 工件 root is tr.Nodes(0), and the 工序 root will be
+                ' tr.Nodes(1).
                 tn1 = tr.Nodes(0)
             Next
 
