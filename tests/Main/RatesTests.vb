@@ -63,6 +63,7 @@ Public Class RatesTests
         Click_8cc321e2(Args(F))
         Dim r = Tables("工价标准").Current, b = Forms(F).Controls("Button4")
         Assert.False(b.Enabled)
+        Assert.Equal({"工件不能为空值!"}, Answering(Sub() Click_4719c584(Args(F))))
         r("工件") = "轴"
         Assert.Equal({"工序不能为空值!"}, Answering(Sub() Click_4719c584(Args(F))))
         r("工序") = "车"
@@ -83,6 +84,15 @@ Public Class RatesTests
         r("工价") = 9
         Answering(Sub() Click_474b8a78(Args(F)))
         Assert.Equal(1.5, r("工价"))
+    End Sub
+
+    <Fact>
+    Public Sub DeleteOnlyOnYes()
+        Three()
+        Answering(Sub() Click_ec4d670b(Args(F)), DialogResult.No)
+        Assert.Equal(3, Tables("工价标准").Rows.Count)
+        Answering(Sub() Click_ec4d670b(Args(F)))
+        Assert.Equal(2, Tables("工价标准").Rows.Count)
     End Sub
 
     <Fact>
