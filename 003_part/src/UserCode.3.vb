@@ -405,7 +405,7 @@ Partial Public Module UserCode
 		End If
 		' The value is wrapped in * so Like matches it anywhere in any of the six columns. An
 		' empty box clears the filter instead.
-		Value = "'*" & Value.Replace("'", "''") & "*'"
+		Value = "'*" & Value & "*'"
 		dbtable.Filter = "员工编号 Like " & Value & " Or 姓名 Like " & Value & " Or 性别 Like " & Value & " Or 身份证 Like " & Value & " Or 毕业院校 Like " & Value & " Or 计薪方式 Like " & Value
 	End Sub
 
