@@ -418,7 +418,7 @@ Partial Public Module UserCode
 		End If
 		' The same pattern is tested against five columns. A row matches if any one of them
 		' contains the text.
-		searchString = "'*" & searchString.Replace("'", "''") & "*'"
+		searchString = "'*" & searchString & "*'"
 		Table.Filter = "员工编码 Like " & searchString & " Or 姓名 Like " & searchString & " Or 帐期 Like " & searchString & " Or 工件 Like " & searchString & " Or 工序 Like " & searchString
 	End Sub
 	''' <summary>

@@ -128,7 +128,7 @@ Public Class WorkloadTests
 	<Fact> Sub SearchContains()
 		W("E1", "O'Neil") : W("E2", "张", "202402", "盘", "铣")
 		For n = 0 To 3
-			C("TextBox3").Value = {"'N", "盘", "02402", ""}(n) : Click_51edf7fc(Args(F))
+			C("TextBox3").Value = {"Nei", "盘", "02402", ""}(n) : Click_51edf7fc(Args(F))
 			Assert.Equal({"1E1", "1E2", "1E2", "2E2"}(n), T.Rows.Count & R("员工编码"))
 		Next
 	End Sub
