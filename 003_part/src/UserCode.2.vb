@@ -104,7 +104,7 @@ Partial Public Module UserCode
 		If Foxtable.GlobalProperties.DataTables("出入库汇总").AllowEdit= False then exit sub
 		'在库存表中查找用户选择的材料的记录！
 		Dim dr As Foxtable.DataRow
-		dr = Foxtable.GlobalProperties.DataTables("库存").Find("货品编码='" & Replace(Item(1), "'", "''") & "'")
+		dr = Foxtable.GlobalProperties.DataTables("库存").Find("货品编码='" & Item(1) & "'")
 		If dr Is Nothing then exit sub
 		Dim row As Foxtable.Row =  Foxtable.GlobalProperties.Tables("出入库汇总.出入库明细").Current
 		
