@@ -62,16 +62,16 @@ Partial Public Module UserCode
 	Public Sub DataFormat_422f4e9c(ByVal e As Foxtable.BindingEventArgs)
 		Dim label2 As Foxtable.WinForm.Label = CType(Foxtable.GlobalProperties.Forms("打印出入库单").Controls("Label4"),Foxtable.WinForm.Label)
 		Dim label1 As Foxtable.WinForm.Label = CType(Foxtable.GlobalProperties.Forms("打印出入库单").Controls("Label1"),Foxtable.WinForm.Label)
-		' Substring(1,2) reads the second and third characters, so the label text must be at least
-		' three characters long or this throws. For example, "XRK01" gives "RK".
-		If label1.Text.Substring(1,2)= "RK" Then 
+		' Substring(0,2) reads the first two characters, the slip type, so the label text must be at
+		' least two characters long or this throws. For example, "RK01" gives "RK".
+		If label1.Text.Substring(0,2)= "RK" Then 
 			label2.Text = "入 库 单"
-			MessageBox.Show ("入库单" & label1.Text.Substring(1,2))
+			MessageBox.Show ("入库单" & label1.Text.Substring(0,2))
 		End If
 		 
-		If label1.Text.Substring(1,2)= "CK" Then 
+		If label1.Text.Substring(0,2)= "CK" Then 
 			label2.Text = "出 库 单"
-			MessageBox.Show ("出库单" & label1.Text.Substring(1,2))
+			MessageBox.Show ("出库单" & label1.Text.Substring(0,2))
 		End If
 		
 	End Sub
