@@ -355,10 +355,10 @@ Partial Public Module UserCode
         Dim Table As Foxtable.Table
         Table = Tables("往来企业")
 
-        ' Double-clicking a top-level node does nothing, and the current filter stays.
-        If e.Node.Level <> 0 Then
+        ' Double-clicking a top-level node other than 加载全部记录 does nothing, and the current filter stays.
+        If e.Node.Level <> 0 OrElse e.Node.Name = "加载全部记录" Then
             Filter = ""
-            Dim t As String = e.Node.FullPath
+            Dim t As String = e.Node.FullPath.Replace("'", "''")
             parts = t.Split("\")
 
             Select Case e.Node.Level
