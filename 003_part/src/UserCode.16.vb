@@ -358,7 +358,7 @@ Partial Public Module UserCode
         ' Double-clicking a top-level node other than 加载全部记录 does nothing, and the current filter stays.
         If e.Node.Level <> 0 OrElse e.Node.Name = "加载全部记录" Then
             Filter = ""
-            Dim t As String = e.Node.FullPath.Replace("'", "''")
+            Dim t As String = e.Node.FullPath
             parts = t.Split("\")
 
             Select Case e.Node.Level

@@ -243,7 +243,7 @@ Partial Public Module UserCode
 
 		GlobalProperties.MainTable = Tables("往来帐")
 		Dim table1 = Tables("往来帐")
-		FullPath = e.Node.FullPath.Replace("'", "''")
+		FullPath = e.Node.FullPath
 		array = FullPath.Split("\")
 		Select Case e.Node.Level
 			Case 0

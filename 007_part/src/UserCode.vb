@@ -34,7 +34,7 @@ Public Module UserCode
     End Sub
     Public Sub DoubleClick(ByVal e As RowColEventArgs)
         If GlobalProperties.Forms("关联工单").Opened Then
-            Dim r = GlobalProperties.DataTables("出入库汇总").DataRows(e.Row.Index)
+            Dim r = e.Row
             Dim r2 = GlobalProperties.Tables("往来帐").Current
             ' Writes this slip's number into the current ledger entry, then closes the form so one
             ' double-click makes one link.

@@ -92,6 +92,7 @@ Namespace Foxtable.WinForm
             If name.StartsWith("GroupBox") Then Return New GroupBox()
             If name.StartsWith("DateTimePicker") Then Return New DateTimePicker()
             If name.StartsWith("ProgressBar") Then Return New ProgressBar()
+            If name.StartsWith("TabControl") Then Return New TabControl()
             Return New Control()
         End Function
 
@@ -179,6 +180,11 @@ Namespace Foxtable.WinForm
         Inherits Control
         Public Property Minimum As Integer
         Public Property Maximum As Integer = 100
+    End Class
+
+    Public Class TabControl
+        Inherits Control
+        Public Property SelectedIndex As Integer
     End Class
 
     Public Class ListBox

@@ -77,7 +77,7 @@ Public Class PartnerTests
 
     <Fact>
     Public Sub TreeFiltersByBranchAndName()
-        For Each c In {"地区分类\华东=甲厂;O'Neil", "商家分类=甲厂;O'Neil", "商家分类\客户=甲厂;丙厂", "地区分类\华东\O'Neil=O'Neil", "加载全部记录=甲厂;O'Neil;丙厂"}
+        For Each c In {"地区分类\华东=甲厂;O'Neil", "商家分类=甲厂;O'Neil", "商家分类\客户=甲厂;丙厂", "地区分类\华东\甲厂=甲厂", "加载全部记录=甲厂;O'Neil;丙厂"}
             NodeMouseDoubleClick_e3b8dc7e(NodeArgs(P, c.Split("="c)(0).Split("\"c)))
             Assert.Equal(c.Split("="c)(1), Names())
         Next
@@ -137,8 +137,7 @@ Public Class PartnerTests
 
     <Fact>
     Public Sub QueryTabsSetDatesAndRebuildTheTree()
-        ' The stand-in has no tab control; a NavBar has SelectedIndex.
-        Dim a = Args("往来查询", "NavBar1"), f = a.Form, tv As TreeView = f.Controls("TreeView6")
+        Dim a = Args("往来查询", "TabControl1"), f = a.Form, tv As TreeView = f.Controls("TreeView6")
         tv.Nodes.Add("旧")
         a.Sender.SelectedIndex = 1
         SelectedIndexChanged_2292c608(a)

@@ -48,7 +48,7 @@ Public Class SlipTests
 
     <Fact>
     Sub GridAndDoubleClick()
-        Slip("CK1")("状态") = "删除"
+        Slip("RK0") : Slip("CK1")("状态") = "删除" : H.Filter = "状态='删除'"
         AddRow("往来帐", "费用流水", "FY1")
         Dim d As New DrawCellEventArgs With {.Row = H.Current}, e As New RowColEventArgs With {.Row = H.Current}
         DrawCell(d) : PrepareEdit(e) : DoubleClick(e)
