@@ -52,6 +52,11 @@ Public MustInherit Class HostTest
         Return New TreeViewEventArgs With {.Form = Forms(form), .Node = node}
     End Function
 
+    ''' <summary>A tree as text: each node's text, its children in brackets, siblings joined with ";".</summary>
+    Protected Shared Function Tree(ByVal nodes As WinForm.TreeNodeCollection) As String
+        Return String.Join(";", Enumerable.Range(0, nodes.Count).Select(Function(i) nodes(i).Text & If(nodes(i).Nodes.Count > 0, "(" & Tree(nodes(i).Nodes) & ")", "")))
+    End Function
+
     ''' <summary>Runs the handler, answering its message boxes with the answers in turn (then Yes); gives their texts.</summary>
     Protected Function Answering(ByVal handler As Action, ByVal ParamArray answers() As Win.DialogResult) As List(Of String)
         Dim shown As New List(Of String)

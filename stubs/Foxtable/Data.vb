@@ -202,13 +202,6 @@ Namespace Foxtable
             End Set
         End Property
 
-        ''' <summary>The row's place among the view's rows.</summary>
-        Public ReadOnly Property Index As Integer
-            Get
-                Return _table.IndexOf(DataRow.Base)
-            End Get
-        End Property
-
         Public Function IsNull(ByVal name As String) As Boolean
             Return DataRow.IsNull(name)
         End Function
@@ -316,10 +309,6 @@ Namespace Foxtable
             Return ViewRows().Count
         End Function
 
-        Friend Function IndexOf(ByVal row As System.Data.DataRow) As Integer
-            Return ViewRows().IndexOf(row)
-        End Function
-
         ''' <summary>0-based; a value outside the rows is ignored. A current row that left the view gives way to the first.</summary>
         Public Property Position As Integer
             Get
@@ -350,10 +339,9 @@ Namespace Foxtable
             Show(DataTable.AddNew().Base)
         End Sub
 
-        Public Function Compute(ByVal expression As String, Optional ByVal filter As String = "") As Object
-            Dim both As String = _filter
-            If filter <> "" Then both = If(both = "", filter, "(" & both & ") And (" & filter & ")")
-            Return DataTable.Compute(expression, both)
+        ''' <summary>Computes the aggregate over the rows the view's filter takes.</summary>
+        Public Function Compute(ByVal expression As String) As Object
+            Return DataTable.Compute(expression, _filter)
         End Function
 
         Public Sub OpenRecordGrid(Optional ByVal mode As Integer = 0)

@@ -241,8 +241,11 @@ Namespace Foxtable.WinForm
             Next
         End Sub
 
+        ''' <summary>Host UI: whether ExpandAll was asked for.</summary>
+        Public Property Expanded As Boolean
+
         Public Sub ExpandAll()
-            Nodes.Expand()
+            Expanded = True
         End Sub
     End Class
 
@@ -287,20 +290,12 @@ Namespace Foxtable.WinForm
         Friend Function Find(ByVal text As String) As TreeNode
             Return _nodes.Find(Function(n) n.Text = text)
         End Function
-
-        Friend Sub Expand()
-            For Each n As TreeNode In _nodes
-                n.Expanded = True
-                n.Nodes.Expand()
-            Next
-        End Sub
     End Class
 
     Public Class TreeNode
         Inherits CustomTreeNodeProperty
         Public ReadOnly Property Parent As TreeNode
         Public ReadOnly Property Nodes As TreeNodeCollection
-        Public Property Expanded As Boolean
 
         Friend Sub New(ByVal name As String, ByVal text As String, ByVal parent As TreeNode)
             Me.Name = name

@@ -17,14 +17,6 @@ Public Class MenuTests
         Return e
     End Function
 
-    Private Function Show(ByVal nodes As TreeNodeCollection) As String
-        Dim s = ""
-        For i = 0 To nodes.Count - 1
-            s &= nodes(i).Text & If(nodes(i).Nodes.Count > 0, "(" & Show(nodes(i).Nodes) & ")", "") & ","
-        Next
-        Return s
-    End Function
-
     <Fact>
     Public Sub PageSetsMainTableAndRebuildsTree()
         AddRow("工价标准", "工序", "车", "工件", "轴")
@@ -32,8 +24,8 @@ Public Class MenuTests
         AddRow("员工工资", "部门", "A", "员工姓名", "甲", "帐期", "202601")
         Forms("菜单").Open()
         Forms("工资统计").Open()
-        Dim pay = "加载全部记录,A(甲(202601,),),"
-        Dim want = {"员工资料||", "工价标准|TreeView2|加载全部记录,车(轴,),", "员工薪资数据|TreeView3|加载全部记录,甲,",
+        Dim pay = "加载全部记录;A(甲(202601))"
+        Dim want = {"员工资料||", "工价标准|TreeView2|加载全部记录;车(轴)", "员工薪资数据|TreeView3|加载全部记录;甲",
                     "员工工资|TreeView5|" & pay, "员工工资|TreeView4|" & pay}
         For i = 0 To 4
             Dim w = want(i).Split("|"c)
@@ -43,7 +35,7 @@ Public Class MenuTests
             SelectedIndexChanged_4ab9e7fe(e)
             Assert.Same(Tables(w(0)), MainTable)
             Assert.Equal(0, MainTable.RecordGrid)
-            If w(1) <> "" Then Assert.Equal(w(2), Show(CType(e.Form.Controls(w(1)), TreeView).Nodes))
+            If w(1) <> "" Then Assert.Equal(w(2), Tree(CType(e.Form.Controls(w(1)), TreeView).Nodes))
         Next
         Assert.True(Forms("菜单").Opened)
         Assert.False(Forms("工资统计").Opened)

@@ -15,10 +15,6 @@ Public Class PartnerTests
         Next
     End Sub
 
-    Private Function Tree(ByVal n As TreeNodeCollection) As String
-        Return String.Join(";", Enumerable.Range(0, n.Count).Select(Function(i) n(i).Text & If(n(i).Nodes.Count > 0, "(" & Tree(n(i).Nodes) & ")", "")))
-    End Function
-
     Private Function Names() As String
         Return String.Join(";", Tables(P).Rows.Select(Function(r) r("商家名称")))
     End Function

@@ -19,14 +19,6 @@ Public Class RatesTests
         Return e.Cancel
     End Function
 
-    Private Function Dump(nodes As WinForm.TreeNodeCollection) As String
-        Dim s = ""
-        For i = 0 To nodes.Count - 1
-            s &= nodes(i).FullPath & ";" & Dump(nodes(i).Nodes)
-        Next
-        Return s
-    End Function
-
     <Fact>
     Public Sub DuplicatePairRefused()
         Three()
@@ -167,13 +159,13 @@ Public Class RatesTests
         Three()
         Dim tv As WinForm.TreeView = Forms(P).Controls("TreeView1")
         AfterLoad_eb9592f1(FormArgs(P))
-        Dim built = Dump(tv.Nodes)
-        Assert.Contains("工件\轴\车|轴|1.5;工序;工序\车;", built)
+        Dim built = Tree(tv.Nodes)
+        Assert.Contains("轴(车|轴|1.5));工序(车(", built)
         Forms(P).Controls("TextBox1").Text = "轴"
         Click_8cee34d6(Args(P))
-        Assert.Equal("加载全部记录;临时检索;车|轴|1.5;", Dump(tv.Nodes))
+        Assert.Equal("加载全部记录;临时检索;车|轴|1.5", Tree(tv.Nodes))
         NodeMouseDoubleClick_2a5e3663(NodeArgs(P, "加载全部记录"))
-        Assert.Equal(built, Dump(tv.Nodes))
+        Assert.Equal(built, Tree(tv.Nodes))
     End Sub
 
     <Fact>

@@ -21,14 +21,6 @@ Public Class StaffTests
         Return String.Join(",", T.Rows.Select(Function(r) r("员工编号")))
     End Function
 
-    Function Tree(n) As String
-        Dim s = ""
-        For i = 0 To n.Count - 1
-            s &= n(i).Text & If(n(i).Nodes.Count > 0, "(" & Tree(n(i).Nodes) & ")", "") & ";"
-        Next
-        Return s
-    End Function
-
     <Fact> Public Sub FormLoadsLists()
         Emp("1", "甲") : Emp("2", "乙", "仓库")
         AddRow("工价标准", "工序", "车")
@@ -128,11 +120,11 @@ Public Class StaffTests
     <Fact> Public Sub PickerTreeAndSearch()
         Emp("1", "甲") : Emp("2", "O'Neil", "仓库")
         AfterLoad_9adae8fa(FormArgs(P))
-        Dim v As Object = Forms(P).Controls("TreeView1"), d = "部门(仓库(O'Neil|2;);车间(甲|1;););"
+        Dim v As Object = Forms(P).Controls("TreeView1"), d = "部门(仓库(O'Neil|2);车间(甲|1))"
         Assert.Equal(d, Tree(v.Nodes))
         Forms(P).Controls("TextBox1").Text = "O'N"
         Click_f812b70f(Args(P))
-        Assert.Equal("加载全部记录;临时检索;O'Neil|2;", Tree(v.Nodes))
+        Assert.Equal("加载全部记录;临时检索;O'Neil|2", Tree(v.Nodes))
         NodeMouseDoubleClick_aecea840(NodeArgs(P, "加载全部记录"))
         Assert.Equal("加载全部记录;" & d, Tree(v.Nodes))
     End Sub

@@ -15,12 +15,6 @@ Public Class StockTests
         AddRow("出入库明细", "出入库单", "RK1")
     End Sub
 
-    Function Paths(ns As WinForm.TreeNodeCollection) As String
-        For i = 0 To ns.Count - 1
-            Paths &= ns(i).Text & "(" & Paths(ns(i).Nodes) & ")"
-        Next
-    End Function
-
     Sub Edit()
         Tables("库存").Current("单位") = "只"
     End Sub
@@ -150,22 +144,22 @@ Public Class StockTests
         v.Nodes.Add("旧")
         Click_de8f9641(Args("导航"))
         Assert.Same(Tables("库存"), MainTable)
-        Assert.Equal("加载全部记录()五金(螺母()螺钉())辅料(胶水())", Paths(v.Nodes))
+        Assert.Equal("加载全部记录;五金(螺母;螺钉);辅料(胶水)", Tree(v.Nodes))
         Click_9521e3d3(Args("导航"))
-        Assert.Equal("加载全部记录()(胶水())一号库(螺钉())二号库(螺母())", Paths(v.Nodes))
+        Assert.Equal("加载全部记录;(胶水);一号库(螺钉);二号库(螺母)", Tree(v.Nodes))
     End Sub
 
     <Fact>
     Sub StockPicker()
         Dim a = Args("库存选择"), v As Object = a.Form.Controls("TreeView1")
         AfterLoad_b8ad0f87(FormArgs("库存选择"))
-        Assert.Equal("加载全部记录()存放仓库(一号库(螺钉|A'1|M3())二号库(螺母|B2|()))货品类型(五金(螺钉|A'1|M3()螺母|B2|())辅料(胶水|C3|()))", Paths(v.Nodes))
+        Assert.Equal("加载全部记录;存放仓库(一号库(螺钉|A'1|M3);二号库(螺母|B2|));货品类型(五金(螺钉|A'1|M3;螺母|B2|);辅料(胶水|C3|))", Tree(v.Nodes))
         a.Form.Controls("TextBox1").Text = "螺'"
         Click_c2e4425c(a)
-        Assert.Equal("临时检索()", Paths(v.Nodes))
+        Assert.Equal("临时检索", Tree(v.Nodes))
         a.Form.Controls("TextBox1").Text = "螺"
         Click_c2e4425c(a)
-        Assert.Equal("临时检索()螺母|B2()螺钉|A'1()", Paths(v.Nodes))
+        Assert.Equal("临时检索;螺母|B2;螺钉|A'1", Tree(v.Nodes))
     End Sub
 
     <Fact>
