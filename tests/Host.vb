@@ -1,5 +1,6 @@
-' The host's side for the tests: a fresh copy of the project for each test, rows put into its tables,
-' the event arguments the host hands over, and answers to every MessageBox, so that no test can hang.
+' The host's side for the tests: a fresh copy of the project (data and form designs) for each test,
+' rows put into its tables, the event arguments the host hands over, and answers to every MessageBox,
+' so that no test can hang.
 Imports System.IO
 Imports System.Reflection
 Imports Win = System.Windows.Forms
@@ -15,7 +16,9 @@ Public MustInherit Class HostTest
 
     Protected Sub New()
         Directory.CreateDirectory(Folder)
-        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "project", GlobalProperties.DataFileName), Path.Combine(Folder, GlobalProperties.DataFileName))
+        For Each f In Directory.GetFiles(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "project"))
+            File.Copy(f, Path.Combine(Folder, Path.GetFileName(f)))
+        Next
         OpenProject(Folder)
     End Sub
 

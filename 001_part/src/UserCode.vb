@@ -27,7 +27,7 @@ Public Module UserCode
             If Row("工件") = "" Or e.NewValue = "" Then Exit Sub
             Dim cancel As DataRow = DataTables("工价标准").Find("工序= '" & Replace(e.NewValue & "", "'", "''") & "' And 工件='" & Replace(Row("工件") & "", "'", "''") & "'", "", 0)
             If cancel IsNot Nothing Then
-                MessageBox.Show("输入的工序工件重复!" & "|" & Row("工序") & "-" & e.NewValue)
+                MessageBox.Show("输入的工序工件重复!" & "|" & e.NewValue & "-" & Row("工件"))
                 e.Cancel = True
                 Exit Sub
             End If

@@ -479,7 +479,7 @@ Partial Public Module UserCode
                 Loop Until Row0 Is Nothing
                 Tables("员工资料").Current.Item("员工编号") = BMD
                 ' The counter row is saved before the employee table.
-                Tables("系统参数表").Current.Save()
+                Rowd1.Save()
 
             End If
 

@@ -209,6 +209,9 @@ Partial Public Module UserCode
 			Foxtable.GlobalProperties.MainTable = Foxtable.GlobalProperties.Tables("员工资料")
 			Foxtable.GlobalProperties.Tables("员工资料").OpenRecordGrid()
 			Foxtable.GlobalProperties.Tables("员工资料").AutoSizeCols(2)
+			Treeview1.Nodes.Clear()
+			Treeview1.BuildTree("员工资料","部门|姓名","","")
+			Dim node1 As Foxtable.WinForm.TreeNode  = Treeview1.Nodes.insert("加载全部记录","加载全部记录",0)
 		Case "工价标准维护"
 			Dim Treeview2 As Foxtable.WinForm.TreeView  = CType(e.Form.Controls("TreeView2"),Foxtable.WinForm.Treeview)
 			Foxtable.GlobalProperties.MainTable = Foxtable.GlobalProperties.Tables("工价标准")

@@ -23,7 +23,7 @@ Public Module UserCode
         ' becomes 00042.
         FAZD_DR("流水") += 1
         DH = FAZD_DR("内容") & FAZD_DR("流水")
-        GlobalProperties.Tables("系统参数表").Current.Save()
+        FAZD_DR.Save()
         Return DH
     End Function
 

@@ -1,14 +1,18 @@
 ' Stands in for the Foxtable host program: the project's tables, forms, user and functions, and the
-' opening of a project from its folder (its data file is a DataSet XML file with its schema inline).
+' opening of a project from its folder (its data file is a DataSet XML file with its schema inline,
+' its form designs a small XML file beside it).
 Imports System.Collections.Generic
 Imports System.IO
 Imports System.Reflection
+Imports System.Xml.Linq
 
 Namespace Foxtable
 
     Public Module GlobalProperties
         ''' <summary>The project's data file, in the project's folder.</summary>
         Public Const DataFileName As String = "data.xml"
+        ''' <summary>The project's form designs, beside the data file.</summary>
+        Public Const DesignFileName As String = "forms.xml"
         ''' <summary>The assembly that holds the project's functions (A&lt;name&gt;).</summary>
         Public Const FunctionsAssembly As String = "Part005"
 
@@ -47,7 +51,7 @@ Namespace Foxtable
             End Get
         End Property
 
-        ''' <summary>Opens the project in the folder: reads its data file, with no form open.</summary>
+        ''' <summary>Opens the project in the folder: reads its data file and form designs, with no form open.</summary>
         Public Sub OpenProject(ByVal folder As String)
             ProjectPath = Path.GetFullPath(folder).TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar
             _dataSet = New System.Data.DataSet()
@@ -55,7 +59,7 @@ Namespace Foxtable
             _dataSet.AcceptChanges()
             _dataTables = New DataTableCollection(_dataSet)
             _tables = New TableCollection(_dataSet)
-            _forms = New WinForm.FormCollection()
+            _forms = New WinForm.FormCollection(XDocument.Load(ProjectPath & DesignFileName).Root)
             MainTable = Nothing
             TableCaptionVisible = True
             User = New ProjectUser()

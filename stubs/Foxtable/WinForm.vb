@@ -1,6 +1,9 @@
 ' Stands in for the Foxtable host program's forms, which its form designer makes: a form of each name,
-' and controls made on first use, of the type that their default name says. Nothing is drawn.
+' and controls made on first use, of the type that their default name says, with what the project's
+' form designs give them (a NavBar's pages, the column a control is bound to). Nothing is drawn.
 Imports System.Collections.Generic
+Imports System.Linq
+Imports System.Xml.Linq
 
 Namespace Foxtable.WinForm
 
@@ -8,6 +11,12 @@ Namespace Foxtable.WinForm
         Implements IEnumerable(Of Form)
 
         Private ReadOnly _forms As New List(Of Form)
+        Private ReadOnly _designs As XElement
+
+        ''' <summary>The forms of the project's form designs (a &lt;forms&gt; element; Nothing for none).</summary>
+        Friend Sub New(Optional ByVal designs As XElement = Nothing)
+            _designs = designs
+        End Sub
 
         ''' <summary>The form of that name; one object per name.</summary>
         Default Public ReadOnly Property Item(ByVal name As String) As Form
@@ -16,6 +25,7 @@ Namespace Foxtable.WinForm
                     If f.Name = name Then Return f
                 Next
                 Dim made As New Form(name)
+                If _designs IsNot Nothing Then made.Design = _designs.Elements("form").FirstOrDefault(Function(d) d.@name = name)
                 _forms.Add(made)
                 Return made
             End Get
@@ -35,6 +45,8 @@ Namespace Foxtable.WinForm
         Public ReadOnly Property Opened As Boolean
         Public ReadOnly Property Controls As ControlCollection
         Public Property ActiveControl As Control
+        ''' <summary>The form's design (a &lt;form&gt; element), or Nothing.</summary>
+        Friend Property Design As XElement
 
         Friend Sub New(ByVal name As String)
             Me.Name = name
@@ -45,8 +57,10 @@ Namespace Foxtable.WinForm
             _Opened = True
         End Sub
 
+        ''' <summary>Closes the form and drops its controls: the next use makes them afresh from the design.</summary>
         Public Sub Close()
             _Opened = False
+            Controls.Clear()
         End Sub
 
         Public Function GernatePrintDoc() As PrintDoc
@@ -72,10 +86,27 @@ Namespace Foxtable.WinForm
                 Dim made As Control = Make(name)
                 made.Name = name
                 made.Form = _form
+                Dim design As XElement = Nothing
+                If _form.Design IsNot Nothing Then design = _form.Design.Elements("control").FirstOrDefault(Function(d) d.@name = name)
+                If design IsNot Nothing Then
+                    If design.@bind IsNot Nothing Then
+                        made.BoundTable = design.@bind.Split("."c)(0)
+                        made.BoundColumn = design.@bind.Split("."c)(1)
+                    End If
+                    If design.@pages IsNot Nothing Then
+                        For Each caption As String In design.@pages.Split("|"c)
+                            CType(made, NavBar).Pages.Add(New NavBarPage With {.ButtonText = caption})
+                        Next
+                    End If
+                End If
                 _controls.Add(made)
                 Return made
             End Get
         End Property
+
+        Friend Sub Clear()
+            _controls.Clear()
+        End Sub
 
         Private Shared Function Make(ByVal name As String) As Control
             If name.StartsWith("TextBox") Then Return New TextBox()
@@ -110,7 +141,27 @@ Namespace Foxtable.WinForm
         Public Property Name As String
         Public Property Form As Form
         Public Property Enabled As Boolean = True
+        ''' <summary>The table and column that the design binds the control to; Nothing when it is not bound.</summary>
+        Friend Property BoundTable As String
+        Friend Property BoundColumn As String
+        Private _value As Object
+
+        ''' <summary>A bound control's value is that column of its table's current row (Nothing with no current row).</summary>
         Public Property Value As Object
+            Get
+                If BoundTable Is Nothing Then Return _value
+                Dim row As Row = Tables(BoundTable).Current
+                Return If(row Is Nothing, Nothing, row(BoundColumn))
+            End Get
+            Set(ByVal v As Object)
+                If BoundTable Is Nothing Then
+                    _value = v
+                    Return
+                End If
+                Dim row As Row = Tables(BoundTable).Current
+                If row IsNot Nothing Then row(BoundColumn) = v
+            End Set
+        End Property
 
         Public Property Text As String
             Get
@@ -201,7 +252,7 @@ Namespace Foxtable.WinForm
         End Property
     End Class
 
-    ''' <summary>A NavBar; the captions of its pages are the form designer's, so the host side adds the pages.</summary>
+    ''' <summary>A NavBar; the captions of its pages come from the form's design.</summary>
     Public Class NavBar
         Inherits Control
         Public ReadOnly Property Pages As New List(Of NavBarPage)

@@ -45,29 +45,22 @@ Public Class LedgerTests
     End Sub
 
     <Fact>
-    Public Sub PartnerBalance()
+    Public Sub PickedPartnerGetsTitleAndBalance()
         Fee("1", "应收款", 1000) : Fee("2", "收款", 400) : Fee("3", "应付款", 300) : Fee("4", "付款", 100)
         Fee("5", "应收款", 50, "状态", "作废") : Fee("6", "应收款", 70, "商家编码", "P2")
-        Forms(F).Controls("DropBox1").Value = "甲厂"
-        Dim a = Args(F, "TextBox1"), shown = {"TextBox001", "TextBox002", "TextBox003", "TextBox04", "TextBox05", "GroupBox2"}
-        a.Sender.Value = "P1"
-        ValueChanged_40340f03(a)
-        Assert.Equal("1000.00|400.00|300.00|100.00|400.00|甲厂-总帐", Texts(F, shown))
-        a.Sender.Value = ""
-        ValueChanged_40340f03(a)
-        Assert.Equal("1000.00|400.00|300.00|100.00|400.00|甲厂-总帐", Texts(F, shown))
-        a.Sender.Value = "P2"
-        ValueChanged_40340f03(a)
-        Assert.Equal("70.00|0.00|0.00|0.00|70.00|甲厂-总帐", Texts(F, shown))
-    End Sub
-
-    <Fact>
-    Public Sub PartnerChoiceTitlesAndOpensThePicker()
-        Forms(F).Controls("DropBox1").Value = "甲厂"
-        ValueChanged_71506d68(Args(F, "DropBox1"))
-        Assert.Equal("甲厂-总帐", Texts(F, "GroupBox2"))
-        ModalButtonClick_71506d68(Args(F, "DropBox1"))
-        Assert.True(Forms("企业检索").Opened)
+        AddRow("往来企业", "商家编码", "P1", "商家名称", "甲厂", "地区分类", "华东")
+        AddRow("往来企业", "商家编码", "P2", "商家名称", "乙厂", "地区分类", "华东")
+        Dim shown = {"TextBox001", "TextBox002", "TextBox003", "TextBox04", "TextBox05", "GroupBox2"}
+        Tables(L).AddNew() : Forms(F).Open()
+        ValueChanged_40340f03(Args(F, "TextBox1"))
+        Assert.Equal("|||||", Texts(F, shown))
+        For Each c In {"甲厂|P1=1000.00|400.00|300.00|100.00|400.00|甲厂-总帐", "乙厂|P2=70.00|0.00|0.00|0.00|70.00|乙厂-总帐"}
+            ModalButtonClick_71506d68(Args(F, "DropBox1"))
+            AfterLoad_55631aa8(FormArgs("企业检索"))
+            NodeMouseDoubleClick_6c9b899c(NodeArgs("企业检索", "地区分类", "华东", c.Split("="c)(0)))
+            ValueChanged_71506d68(Args(F, "DropBox1")) : ValueChanged_40340f03(Args(F, "TextBox1"))
+            Assert.Equal(c.Split("="c)(1), Texts(F, shown))
+        Next
     End Sub
 
     <Fact>
@@ -138,6 +131,7 @@ Public Class LedgerTests
     <Fact>
     Public Sub FeeNumberMovesOnAndRestartsInANewYear()
         Dim y = Now.Year, r = DataTables("系统参数表").Find("类别='费用编号'")
+        Tables("系统参数表").Position = 1
         r("流水") = y * 100000 + 41 : r.Save()
         Assert.Equal("FY" & y & "00042", Functions.Execute("GET_FY_NUB"))
         r("流水") = 201900041 : r.Save()

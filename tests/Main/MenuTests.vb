@@ -7,13 +7,7 @@ Public Class MenuTests
 
     Private Function Page(ByVal index As Integer) As ControlEventArgs
         Dim e = Args("菜单", "NavBar1")
-        Dim nav As NavBar = e.Sender
-        If nav.Pages.Count = 0 Then
-            For Each p In {"员工信息维护", "工价标准维护", "员工工作量录入", "计算员工工资", "员工工资查询及统计"}
-                nav.Pages.Add(New NavBarPage With {.ButtonText = p})
-            Next
-        End If
-        nav.SelectedIndex = index
+        e.Sender.SelectedIndex = index
         Return e
     End Function
 
@@ -22,10 +16,11 @@ Public Class MenuTests
         AddRow("工价标准", "工序", "车", "工件", "轴")
         AddRow("员工薪资数据", "姓名", "甲")
         AddRow("员工工资", "部门", "A", "员工姓名", "甲", "帐期", "202601")
-        Forms("菜单").Open()
+        AddRow("员工资料", "部门", "A", "姓名", "甲")
+        SelectTab_5a7dd268(New RibbonTabEventArgs())
         Forms("工资统计").Open()
         Dim pay = "加载全部记录;A(甲(202601))"
-        Dim want = {"员工资料||", "工价标准|TreeView2|加载全部记录;车(轴)", "员工薪资数据|TreeView3|加载全部记录;甲",
+        Dim want = {"员工资料|TreeView1|加载全部记录;A(甲)", "工价标准|TreeView2|加载全部记录;车(轴)", "员工薪资数据|TreeView3|加载全部记录;甲",
                     "员工工资|TreeView5|" & pay, "员工工资|TreeView4|" & pay}
         For i = 0 To 4
             Dim w = want(i).Split("|"c)
@@ -35,7 +30,7 @@ Public Class MenuTests
             SelectedIndexChanged_4ab9e7fe(e)
             Assert.Same(Tables(w(0)), MainTable)
             Assert.Equal(0, MainTable.RecordGrid)
-            If w(1) <> "" Then Assert.Equal(w(2), Tree(CType(e.Form.Controls(w(1)), TreeView).Nodes))
+            Assert.Equal(w(2), Tree(CType(e.Form.Controls(w(1)), TreeView).Nodes))
         Next
         Assert.True(Forms("菜单").Opened)
         Assert.False(Forms("工资统计").Opened)
@@ -43,7 +38,7 @@ Public Class MenuTests
 
     <Fact>
     Public Sub DoubleClickOpensPageFormAlone()
-        Forms("菜单").Open()
+        SelectTab_5a7dd268(New RibbonTabEventArgs())
         Dim before = "往来帐处理"
         Forms(before).Open()
         Dim want = {"员工资料|员工资料维护", "工价标准|工件标准维护", "员工薪资数据|员工工作量", "员工工资|计算员工工资", "员工工资|工资统计"}

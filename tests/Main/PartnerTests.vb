@@ -20,11 +20,14 @@ Public Class PartnerTests
     End Function
 
     <Fact>
-    Public Sub FormOpensWithListsAndTree()
-        AfterLoad_b2117a09(FormArgs(P))
-        Dim c = Forms(P).Controls, c1 As ComboBox = c("ComboBox1"), c2 As ComboBox = c("ComboBox2"), tv As TreeView = c("TreeView1")
-        Assert.Equal("供货商|客户 华东|华南", c1.ComboList & " " & c2.ComboList)
-        Assert.Equal("加载全部记录;地区分类(华东(甲厂;O'Neil);华南(丙厂));商家分类(供货商(O'Neil);客户(甲厂;丙厂))", Tree(tv.Nodes))
+    Public Sub FormOpensWithListsAndTreeEachTime()
+        For Each reopen In {False, True}
+            If reopen Then Forms(P).Close()
+            Forms(P).Open() : AfterLoad_b2117a09(FormArgs(P))
+            Dim c = Forms(P).Controls, c1 As ComboBox = c("ComboBox1"), c2 As ComboBox = c("ComboBox2"), tv As TreeView = c("TreeView1")
+            Assert.Equal("供货商|客户 华东|华南", c1.ComboList & " " & c2.ComboList)
+            Assert.Equal("加载全部记录;地区分类(华东(甲厂;O'Neil);华南(丙厂));商家分类(供货商(O'Neil);客户(甲厂;丙厂))", Tree(tv.Nodes))
+        Next
     End Sub
 
     <Fact>
@@ -123,7 +126,7 @@ Public Class PartnerTests
         Assert.Equal("O'NeilP2;O'NeilP2;O'NeilP2", picked())
         Assert.True(DataTables("出入库明细").AllowEdit)
         Assert.False(f.Opened)
-        f.Open()
+        f.Open() : AfterLoad_55631aa8(FormArgs(S))
         NodeMouseDoubleClick_6c9b899c(NodeArgs(S, "地区分类", "华南"))
         Assert.True(f.Opened)
         NodeMouseDoubleClick_6c9b899c(NodeArgs(S, "地区分类", "华南", "丙厂|P3"))

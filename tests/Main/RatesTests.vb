@@ -22,18 +22,20 @@ Public Class RatesTests
     <Fact>
     Public Sub DuplicatePairRefused()
         Three()
-        Dim e As New DataColEventArgs With {.DataCol = DataTables("工价标准").DataCols("工件"), .NewValue = "盘"}
-        Assert.Equal({"输入的工序工件重复!|车-盘"}, Answering(Sub() DataColChanging(e)))
-        Assert.True(e.Cancel)
+        AddRow("工价标准", "工件", "轴", "工序", "铣")
+        For Each c In {"工件=盘=车-盘", "工序=铣=铣-轴"}
+            Dim p = c.Split("="c)
+            Dim e As New DataColEventArgs With {.DataCol = DataTables("工价标准").DataCols(p(0)), .NewValue = p(1)}
+            Assert.Equal({"输入的工序工件重复!|" & p(2)}, Answering(Sub() DataColChanging(e)))
+            Assert.True(e.Cancel)
+        Next
     End Sub
 
     <Fact>
     Public Sub PairCheckSkipsBlanksAndQuotes()
         Three()
-        AddRow("工价标准", "工件", "轴", "工序", "铣")
         AddRow("工价标准", "工件", "", "工序", "车")
         AddRow("工价标准", "工件", "套", "工序", "")
-        Assert.True(Change("工序", "铣"))
         Assert.False(Change("工件", "o'k"))
         Assert.False(Change("工序", "o'k"))
         Assert.False(Change("工件", ""))

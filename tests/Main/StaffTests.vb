@@ -39,8 +39,8 @@ Public Class StaffTests
         r("参加工作时间") = Today : r("计薪方式") = "计时"
         Assert.Equal("记录保存完毕!", Say(Sub() Click_e7c64286(X)))
         Assert.True(C("Button4").Enabled)
-        Assert.Equal(2, DataTables("系统参数表").Find("类别='员工编码'")("流水"))
         OpenProject(Folder)
+        Assert.Equal(2, DataTables("系统参数表").Find("类别='员工编码'")("流水"))
         Assert.Equal("YG0002", DataTables("员工资料").Find("姓名='乙'")("员工编号"))
     End Sub
 
@@ -133,16 +133,17 @@ Public Class StaffTests
         Emp("1", "甲") : Emp("2", "乙", , "计时") : Emp("3", "丙", , "包月")
         AddRow("员工薪资数据", "工件", "轴", "工价", 3, "数量", 5)
         Dim w = Forms(P), r = Tables("员工薪资数据").Current, b = Forms("员工工作量").Controls("TextBox2")
-        b.Form.Open() : w.Open()
-        AfterLoad_9adae8fa(FormArgs(P))
-        Dim pick = Function(n$) Say(Sub() NodeMouseDoubleClick_aecea840(NodeArgs(P, n)))
+        b.Form.Open()
+        Dim pick = Function(n$) Say(Sub()
+                                        w.Open() : AfterLoad_9adae8fa(FormArgs(P))
+                                        NodeMouseDoubleClick_aecea840(NodeArgs(P, n))
+                                    End Sub)
         Dim row = Function() String.Join(",", r("员工编码"), r("姓名"), r("工序"), r("工件"), r("工价"), r("数量"), b.Text)
         pick("甲|1")
         Assert.Equal("1,甲,车,,3,0,计件", row())
         Assert.False(w.Opened)
-        w.Open() : pick("乙|2")
+        pick("乙|2")
         Assert.Equal("2,乙,计时,计时,20,0,计时", row())
-        w.Open()
         Assert.Equal("只有计时或计件的计薪方式方可以录入!", pick("丙|3"))
         Assert.True(w.Opened)
     End Sub

@@ -54,27 +54,27 @@ Public Class WorkloadTests
 	End Sub
 
 	<Fact> Sub NewLineClones()
-		W("E1", "张")
+		W("E1", "") : W("E2", "张")
 		Assert.Equal({"请选择姓名!"}, Ask(AddressOf Click_df41b1c0))
-		C("DropBox1").Value = "E1"
+		T.Position = 1
 		Assert.Equal({"请选择帐期!"}, Ask(AddressOf Click_df41b1c0))
 		Pick("202401") : C("TextBox2").Value = "计件"
 		Assert.Empty(Ask(AddressOf Click_df41b1c0))
 		Assert.Equal({"", 0.0, 0.0}, {R("工件"), R("工价"), R("数量")})
 		Assert.Equal({"当前行已经被修改!请先撤销修改后再加入新记录!"}, Ask(AddressOf Click_df41b1c0))
-		T.Position = 0 : C("TextBox2").Value = "计时"
+		T.Position = 1 : C("TextBox2").Value = "计时"
 		Ask(AddressOf Click_df41b1c0)
-		Assert.Equal({"计时", "计时", 2.0, 3}, {R("工件"), R("工序"), R("工价"), T.Rows.Count})
+		Assert.Equal({"计时", "计时", 2.0, 4}, {R("工件"), R("工序"), R("工价"), T.Rows.Count})
 	End Sub
 
-	<Fact> Sub SaveChecksThenSaves()
-		AddRow("员工资料", "员工编号", "E1", "计薪方式", "计件")
-		G.Open() : Pick("202401")
-		T.AddNew() : T.Current("员工编码") = "E1"
+	<Fact> Sub PickedLineSaves()
+		AddRow("员工资料", "员工编号", "E1", "姓名", "张", "计薪方式", "计件")
+		G.Open() : Pick("202401") : T.AddNew()
 		Assert.Empty(Ask(AddressOf Click_ccd29ab3))
-		C("DropBox1").Value = "E1"
-		Dim v = {"姓名", "张", "帐期", "202401", "工件", "轴", "工序", "车", "数量", 2, "工价", 1.5}
-		For Each s In {"请选择姓名!", "请选择帐期!", "请选择工件!", "请选择工序!", "数量不可以为 0!", "工价不可以为 0!"}
+		Forms("员工检索").Open() : AfterLoad_9adae8fa(FormArgs("员工检索"))
+		NodeMouseDoubleClick_aecea840(NodeArgs("员工检索", "张|E1"))
+		Dim v = {"帐期", "202401", "工件", "轴", "工序", "车", "数量", 2, "工价", 1.5}
+		For Each s In {"请选择帐期!", "请选择工件!", "请选择工序!", "数量不可以为 0!", "工价不可以为 0!"}
 			Assert.Equal({s}, Ask(AddressOf Click_ccd29ab3))
 			T.Current(v(0)) = v(1) : v = v.Skip(2).ToArray()
 		Next
@@ -145,7 +145,7 @@ Public Class WorkloadTests
 	<Fact> Sub PayMethod()
 		AddRow("员工资料", "员工编号", "E1", "薪资", 30)
 		W("E1", "张")
-		C("TextBox2").Value = "计时" : C("TextBox1").Value = "E1"
+		C("TextBox2").Value = "计时"
 		ValueChanged_bbc50000(Args(F))
 		Assert.Equal({"", "", "小时工资:", "工时:", "计时", "计时", 30.0}, {C("Label4").Text, C("Label5").Text, C("Label6").Text, C("Label9").Text, R("工件"), R("工序"), R("工价")})
 		Assert.False(C("ComboBox1").Enabled Or C("ComboBox2").Enabled)
@@ -157,13 +157,13 @@ Public Class WorkloadTests
 
 	<Fact> Sub RateLookup()
 		AddRow("工价标准", "工件", "轴", "工序", "车", "工价", 2.5)
-		W("E1", "张", , "")
+		W("E1", "张", , "", "")
 		C("ComboBox2").Value = "轴"
 		ValueChanged_bcb5a01f(Args(F))
 		Assert.Equal("", R("工件"))
 		C("ComboBox1").Value = "车"
 		ValueChanged_bcb5a01f(Args(F))
-		Assert.Equal({"轴", 2.5}, {R("工件"), R("工价")})
+		Assert.Equal({"车", "轴", 2.5}, {R("工序"), R("工件"), R("工价")})
 		C("ComboBox2").Value = "盘"
 		ValueChanged_bcb5a01f(Args(F))
 		Assert.Equal(0.0, R("工价"))

@@ -21,11 +21,11 @@ Public Class SlipTests
     <Fact>
     Sub SlipTitle()
         Dim e As New BindingEventArgs With {.Form = P, .Value = 100}, t = P.Controls("Label4")
-        P.Controls("Label1").Text = "RK202601"
+        Slip("RK202601") : Slip("CK202601")
         DataFormat_94bbb1c3(e)
         Assert.Equal({"壹佰元整", "示例工厂入库单"}, {e.Value, t.Text})
         Assert.Equal("入库单RK|入 库 单", Ask(Sub() DataFormat_422f4e9c(e)) & "|" & t.Text)
-        P.Controls("Label1").Text = "CK202601"
+        H.Position = 1
         DataFormat_94bbb1c3(e)
         Assert.Equal("示例工厂出库单", t.Text)
         Assert.Equal("出库单CK|出 库 单", Ask(Sub() DataFormat_422f4e9c(e)) & "|" & t.Text)
@@ -41,9 +41,8 @@ Public Class SlipTests
         Assert.Equal("壹佰元整", c.Text)
         AddRow("出入库明细", "出入库单", "RK1", "数量", 2, "单价", 3)
         AddRow("出入库明细", "出入库单", "RK2", "数量", 5, "单价", 5)
-        I.Controls("TextBox1").Value = "RK1"
         TextChanged_7ae7c7f9(A) : ValueChanged_4d3a638c(A)
-        Assert.Equal({6.0, "陆元整"}, {I.Controls("TextBox5").Value, c.Text})
+        Assert.Equal({6.0, "陆元整"}, {H.Current("金额"), c.Text})
     End Sub
 
     <Fact>

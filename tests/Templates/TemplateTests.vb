@@ -24,14 +24,13 @@ Public Class TemplateTests
     <Fact>
     Public Sub TemplatePriceFollowsLines()
         AddRow("模板汇总", "模板编号", "MB1")
+        AddRow("模板汇总", "模板编号", "MB9")
         AddRow("模板明细", "模板编号", "MB1", "数量", 2, "单价", 5)
         AddRow("模板明细", "模板编号", "MB1", "数量", 1, "单价", 2.5)
         AddRow("模板明细", "模板编号", "MB2", "数量", 1, "单价", 100)
-        Dim box = Forms("模板操作").Controls("TextBox1")
-        box.Value = "MB1"
         DataColChanged(New DataColEventArgs With {.DataCol = DataTables("模板明细").DataCols("数量")})
         Assert.Equal(12.5, Tables("模板汇总").Current("单价"))
-        box.Value = "MB9"
+        Tables("模板汇总").Position = 1
         DataColChanged(New DataColEventArgs With {.DataCol = DataTables("模板明细").DataCols("单价")})
         Assert.Equal(0.0, Tables("模板汇总").Current("单价"))
     End Sub
@@ -49,11 +48,12 @@ Public Class TemplateTests
     <Fact>
     Public Sub AddLine()
         AddRow("模板汇总", "模板编号", "MB1")
-        AddRow("模板明细", "模板编号", "MB1", "数量", 2, "单价", 3)
-        Forms("模板操作").Controls("TextBox1").Value = "MB1"
+        AddRow("模板汇总", "模板编号", "MB2")
+        AddRow("模板明细", "模板编号", "MB2", "数量", 2, "单价", 3)
+        Tables("模板汇总").Position = 1
         Click_59bc7ff4(Args("模板操作"))
         Assert.Equal(6.0, Tables("模板汇总").Current("单价"))
-        Assert.Equal(2, DataTables("模板明细").Select("模板编号='MB1'").Count)
+        Assert.Equal(2, DataTables("模板明细").Select("模板编号='MB2'").Count)
         Assert.Equal("", Tables("模板明细").Current("货品编码"))
     End Sub
 
