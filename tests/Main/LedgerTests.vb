@@ -56,6 +56,7 @@ Public Class LedgerTests
         Assert.Equal("|||||", Texts(F, shown))
         For Each c In {"甲厂|P1=1000.00|400.00|300.00|100.00|400.00|甲厂-总帐", "乙厂|P2=70.00|0.00|0.00|0.00|70.00|乙厂-总帐"}
             ModalButtonClick_71506d68(Args(F, "DropBox1"))
+            Assert.True(Forms("企业检索").Opened)
             AfterLoad_55631aa8(FormArgs("企业检索"))
             NodeMouseDoubleClick_6c9b899c(NodeArgs("企业检索", "地区分类", "华东", c.Split("="c)(0)))
             ValueChanged_71506d68(Args(F, "DropBox1")) : ValueChanged_40340f03(Args(F, "TextBox1"))
