@@ -25,7 +25,7 @@ Partial Public Module UserCode
         For Each DepartNode As String In DepartList
             ParentNode.Nodes.Add(DepartNode)
             ParentNode = ParentNode.Nodes(TreeIndex)
-            StaffRows = DataTables("员工资料").Select("部门='" & DepartNode & "'", "部门 ASC")
+            StaffRows = DataTables("员工资料").Select("部门='" & Replace(DepartNode, "'", "''") & "'", "部门 ASC")
             For Each StaffRow As DataRow In StaffRows
                 ' The name|id form is what the double-click handler recognises. It splits on the
                 ' bar and looks the employee up by the second part.
@@ -53,7 +53,7 @@ Partial Public Module UserCode
             For Each DepartNODE As String In DepartList
                 ParentNode1.Nodes.Add(DepartNODE)
                 ParentNode1 = ParentNode1.Nodes(TreeIndex)
-                ProductRows = DataTables("员工资料").Select("部门='" & DepartNODE & "'", "部门 ASC")
+                ProductRows = DataTables("员工资料").Select("部门='" & Replace(DepartNODE, "'", "''") & "'", "部门 ASC")
                 For Each DepartItemNODE As DataRow In ProductRows
                     ParentNode1.Nodes.Add(DepartItemNODE("姓名") & "|" & DepartItemNODE("员工编号"))
                 Next
@@ -76,10 +76,12 @@ Partial Public Module UserCode
             Dim Findstaff As DataRow = DataTables("员工资料").Find("员工编号 = '" & stringlist(1) & "'")
             If Not Findstaff Is Nothing AndAlso Forms("员工工作量").Opened = True Then
                 Dim dr As Row = Tables("员工薪资数据").Current
-                ' With no current row, the last row of the grid is used instead.
+                ' With no current row, the last row of the grid is used instead; an empty grid gets a
+                ' new row.
                 If dr Is Nothing Then
                     Tables("员工薪资数据").Position = Tables("员工薪资数据").Rows.Count - 1
                     dr = Tables("员工薪资数据").Current
+                    If dr Is Nothing Then Tables("员工薪资数据").AddNew() : dr = Tables("员工薪资数据").Current
                 End If
                 ' Piece workers leave the rate column untouched. Hourly workers take their 薪资 as
                 ' the rate, with fixed 计时 labels. Other methods are refused and the picker stays

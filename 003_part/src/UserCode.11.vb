@@ -22,11 +22,11 @@ Partial Public Module UserCode
 
         Select Case e.Node.Level
             Case 0
-                Filter = "[部门] = '" & s(0) & "'"
+                Filter = "[部门] = '" & Replace(s(0), "'", "''") & "'"
             Case 1
-                Filter = "[部门]  = '" & s(0) & "' And [员工姓名] = '" & s(1) & "'"
+                Filter = "[部门]  = '" & Replace(s(0), "'", "''") & "' And [员工姓名] = '" & Replace(s(1), "'", "''") & "'"
             Case 2
-                Filter = "[部门]  = '" & s(0) & "' And [员工姓名] = '" & s(1) & "' And [帐期] = '" & s(2) & "'"
+                Filter = "[部门]  = '" & Replace(s(0), "'", "''") & "' And [员工姓名] = '" & Replace(s(1), "'", "''") & "' And [帐期] = '" & s(2) & "'"
             Case Else
         End Select
         ' Overrides the level-0 filter, so this node shows every row.

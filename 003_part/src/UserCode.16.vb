@@ -16,7 +16,7 @@ Partial Public Module UserCode
         TextBox49 = e.Form.Controls("Label17")
         Dim FeiYong As String
 
-        For Each row As Foxtable.Row In Tables("往来帐")
+        For Each row As Foxtable.Row In Tables("往来帐").Rows.ToArray()
             FeiYong = row.Item("关联工单")
 
             If FeiYong.Contains("FY") = False Then
@@ -37,10 +37,9 @@ Partial Public Module UserCode
         ' This runs after the loop, so the sum covers only the rows that were left.
         Total = Tables("往来帐").Compute("Sum(金额)")
 
-        ' With a total of 1234.5 this gives "1234.50  元". The uppercase amount below is derived
-        ' from this text, not from Total.
+        ' With a total of 1234.5 this gives "1234.50  元".
         TextBox48.Text = Format(Total, "0.00") & "  元"
-        TextBox49.Text = CUMoney(TextBox48.Text)
+        TextBox49.Text = CUMoney(Total)
 
     End Sub
 
@@ -91,11 +90,11 @@ Partial Public Module UserCode
         Select Case e.Node.Level
 
             Case 0
-                myString = "[部门] = '" & parts(0) & "'"
+                myString = "[部门] = '" & Replace(parts(0), "'", "''") & "'"
             Case 1
-                myString = "[部门]  = '" & parts(0) & "'" & " And " & "[员工姓名] = '" & parts(1) & "'"
+                myString = "[部门]  = '" & Replace(parts(0), "'", "''") & "'" & " And " & "[员工姓名] = '" & Replace(parts(1), "'", "''") & "'"
             Case 2
-                myString = "[部门]  = '" & parts(0) & "'" & " And " & "[员工姓名] = '" & parts(1) & "'" _
+                myString = "[部门]  = '" & Replace(parts(0), "'", "''") & "'" & " And " & "[员工姓名] = '" & Replace(parts(1), "'", "''") & "'" _
                 & " And " & "[帐期] = '" & parts(2) & "'"
 
         End Select
@@ -622,6 +621,7 @@ Partial Public Module UserCode
 
             If Table.Position >= Table.Rows.Count - 1 Then
                 MessageBox.Show("已经移动到最底部! ")
+                Exit Sub
             End If
 
             Table.Position = Table.Position + 1

@@ -91,6 +91,7 @@ Partial Public Module UserCode
         If oTable.Current.DataRow.RowState = DataRowState.Unchanged Then
             If oTable.Position >= oTable.Rows.Count - 1 Then
                 MessageBox.Show("已经移动到最底部! ")
+                Exit Sub
             End If
             oTable.Position += 1
         Else

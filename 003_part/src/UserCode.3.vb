@@ -53,9 +53,9 @@ Partial Public Module UserCode
 			Exit Sub
 		End If
 		Dim dbtable = Tables("出入库明细")
-		' Only a slip whose number equals this literal may take new lines. Every other slip counts
-		' as historical, and lines can only be added by deleting and re-entering the whole slip.
-		If Tables("出入库汇总").Current("出入库单") = "ZZZZZZZZZZ" Then
+		' Only a slip not yet saved may take new lines. Every saved slip counts as historical, and
+		' lines can only be added by deleting and re-entering the whole slip.
+		If Tables("出入库汇总").Current.DataRow.RowState = DataRowState.Added Then
 			dbtable.AddNew()
 			dbtable.Current("出入库单") = Tables("出入库汇总").Current("出入库单")
 			dbtable.Current("变更日期") = DateTime.Now
@@ -337,7 +337,7 @@ Partial Public Module UserCode
 		array = FullPath.Split("\")
 		Select Case e.Node.Level
 			Case 0
-				Filter = "[姓名] = '" & array(0) & "'"
+				Filter = "[姓名] = '" & Replace(array(0), "'", "''") & "'"
 		End Select
 		If e.Node.Name = "加载全部记录" Then
 			Filter = ""

@@ -354,9 +354,9 @@ Partial Public Module UserCode
         Dim nameValues() As String = e.Node.FullPath.Split(New Char() {"\"c})
         Select Case e.Node.Level
             Case 0
-                condition = "[部门] = '" & nameValues(0) & "'"
+                condition = "[部门] = '" & Replace(nameValues(0), "'", "''") & "'"
             Case 1
-                condition = "[部门]  = '" & nameValues(0) & "' And [姓名] = '" & nameValues(1) & "'"
+                condition = "[部门]  = '" & Replace(nameValues(0), "'", "''") & "' And [姓名] = '" & Replace(nameValues(1), "'", "''") & "'"
         End Select
 
         If e.Node.Name = "加载全部记录" Then
@@ -501,9 +501,9 @@ Partial Public Module UserCode
         ' Redraw is stopped here, so every exit after this point resumes it. The earlier exits
         ' come before the stop and need no resume.
         ckmin.StopRedraw()
-        ' Only lines whose 出入库单 equals this literal can be deleted here. All others must be
-        ' removed with the whole order.
-        If ckmin.Current("出入库单") = "ZZZZZZZZZZ" Then
+        ' Only lines not yet saved can be deleted here. All others must be removed with the whole
+        ' order.
+        If ckmin.Current.DataRow.RowState = DataRowState.Added Then
             Dim dg1 As DialogResult
 
             dg1 = MessageBox.Show("确认是否真的要删除?", "提示", MessageBoxButtons.YesNo, MessageBoxIcon.Question)

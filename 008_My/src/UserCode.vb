@@ -22,7 +22,7 @@ Public Module UserCode
             If dr IsNot Nothing Then
                 e.Cancel = True
                 MessageBox.Show("货品编码有重复值!" & e.NewValue)
-                GlobalProperties.Tables("模板明细").Position = GlobalProperties.Tables("模板明细").Rows.Count - 1
+                GlobalProperties.Tables("模板明细").Position = GlobalProperties.Tables("模板明细").FindRow(e.DataRow)
                 GlobalProperties.Tables("模板明细").Current("货品编码") = ""
             End If
         End If

@@ -305,6 +305,11 @@ Namespace Foxtable
             End Get
         End Property
 
+        ''' <summary>The row's position in the view; -1 when it isn't shown.</summary>
+        Public Function FindRow(ByVal row As DataRow) As Integer
+            Return ViewRows().IndexOf(row.Base)
+        End Function
+
         Public Function Count(Optional ByVal all As Boolean = False) As Integer
             Return ViewRows().Count
         End Function

@@ -23,6 +23,7 @@ Namespace Foxtable
 
     Public Class DataColEventArgs
         Public Property DataCol As DataCol
+        Public Property DataRow As DataRow
         Public Property NewValue As Object
         Public Property Cancel As Boolean
     End Class

@@ -69,7 +69,7 @@ Public Class WorkloadTests
 
 	<Fact> Sub PickedLineSaves()
 		AddRow("员工资料", "员工编号", "E1", "姓名", "张", "计薪方式", "计件")
-		G.Open() : Pick("202401") : T.AddNew()
+		G.Open() : Pick("202401")
 		Assert.Empty(Ask(AddressOf Click_ccd29ab3))
 		Forms("员工检索").Open() : AfterLoad_9adae8fa(FormArgs("员工检索"))
 		NodeMouseDoubleClick_aecea840(NodeArgs("员工检索", "张|E1"))

@@ -87,18 +87,19 @@ Public Class SlipTests
 
     <Fact>
     Sub LinesByOperatorOnNewSlips()
-        Slip("ZZZZZZZZZZ") : Slip("RK1") : AddRow("出入库明细", "出入库单", "RK1")
+        Slip("RK1") : AddRow("出入库明细", "出入库单", "RK1")
+        H.AddNew() : H.Current("出入库单") = "RK2" : H.Current("操作员") = "张"
         Dim add As Action = Sub() Click_5e592588(A), del As Action = Sub() Click_30c31b73(A)
         Assert.Matches("^该工单不是您录入的.*\|该工单不是您录入的", Ask(add, del))
         User.Name = "张"
         Ask(add, add)
-        Assert.Equal({"ZZZZZZZZZZ", "正常", 3, False}, {L.Current("出入库单"), L.Current("状态"), L.Rows.Count, L.Current.IsNull("变更日期")})
+        Assert.Equal({"RK2", "正常", 3, False}, {L.Current("出入库单"), L.Current("状态"), L.Rows.Count, L.Current.IsNull("变更日期")})
         I.Open() : Click_c112b9dc(A) : Click_c112b9dc(A)
         Assert.True(L.Rows.Count = 2 And Not I.Opened)
         L.Position = 1 : Answering(del, D.No)
         Dim n = L.Rows.Count : Ask(del)
         Assert.Equal({2, 1}, {n, L.Rows.Count})
-        H.Position = 1
+        H.Position = 0
         Assert.Matches("^历史工单不可以删除.*\|历史工单不可以随意改加", Ask(del, add))
     End Sub
 

@@ -7,17 +7,18 @@ Public Class TemplateTests
 
     <Fact>
     Public Sub DuplicateItemRefused()
-        AddRow("模板明细", "货品编码", "A'1")
+        Dim a = AddRow("模板明细", "货品编码", "A'1")
         Dim r = AddRow("模板明细", "货品编码", "B")
-        Dim host = Function(v As String)
-                       Dim e As New DataColEventArgs With {.DataCol = DataTables("模板明细").DataCols("货品编码"), .NewValue = v}
+        Dim host = Function(row As DataRow, v As String)
+                       Dim e As New DataColEventArgs With {.DataCol = DataTables("模板明细").DataCols("货品编码"), .DataRow = row, .NewValue = v}
                        Dim shown = Answering(Sub() DataColChanging(e))
-                       If Not e.Cancel Then r("货品编码") = e.NewValue
+                       If Not e.Cancel Then row("货品编码") = e.NewValue
                        Return shown
                    End Function
-        Assert.Equal({"货品编码有重复值!A'1"}, host("A'1"))
+        Assert.Equal({"货品编码有重复值!A'1"}, host(r, "A'1"))
         Assert.Equal("", r("货品编码"))
-        Assert.Empty(host("C"))
+        Assert.Empty(host(r, "C"))
+        host(a, "C")
         Assert.Equal("C", r("货品编码"))
     End Sub
 
