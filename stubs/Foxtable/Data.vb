@@ -244,10 +244,9 @@ Namespace Foxtable
         Public ReadOnly Property DataTable As DataTable
         Public ReadOnly Property Cols As New ColCollection()
         Public Property Visible As Boolean = True
-        ''' <summary>Host UI: the record grid's mode, the column sizing asked for (-1 before any) and redraw.</summary>
+        ''' <summary>Host UI: the record grid's mode and the column sizing asked for (-1 before any).</summary>
         Public Property RecordGrid As Integer = -1
         Public Property AutoSizeMode As Integer = -1
-        Public Property Redraw As Boolean = True
 
         Friend Sub New(ByVal name As String, ByVal data As DataTable, ByVal parent As Table, ByVal relation As System.Data.DataRelation)
             Me.Name = name
@@ -357,12 +356,11 @@ Namespace Foxtable
             AutoSizeMode = mode
         End Sub
 
+        ''' <summary>Host UI: nothing is drawn.</summary>
         Public Sub StopRedraw()
-            Redraw = False
         End Sub
 
         Public Sub ResumeRedraw()
-            Redraw = True
         End Sub
 
         Public Function GetEnumerator() As IEnumerator(Of Row) Implements IEnumerable(Of Row).GetEnumerator

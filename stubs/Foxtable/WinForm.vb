@@ -292,11 +292,8 @@ Namespace Foxtable.WinForm
             Next
         End Sub
 
-        ''' <summary>Host UI: whether ExpandAll was asked for.</summary>
-        Public Property Expanded As Boolean
-
+        ''' <summary>Host UI: nothing is drawn.</summary>
         Public Sub ExpandAll()
-            Expanded = True
         End Sub
     End Class
 
