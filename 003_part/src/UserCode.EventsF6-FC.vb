@@ -38,7 +38,7 @@ Partial Public Module UserCode
             End Select
         End If
         ' This node clears any filter chosen above, whichever radio button is checked.
-        If CType(e.Node, Foxtable.CustomTreeNodeProperty).Name = "加载全部记录" Then
+        If e.Node.Name = "加载全部记录" Then
             filter_ = ""
         End If
         tb出入库汇总.Filter = filter_

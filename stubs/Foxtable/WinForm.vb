@@ -341,7 +341,8 @@ Namespace Foxtable.WinForm
     End Class
 
     Public Class TreeNode
-        Inherits CustomTreeNodeProperty
+        Public Property Name As String
+        Public Property Text As String
         Public ReadOnly Property Parent As TreeNode
         Public ReadOnly Property Nodes As TreeNodeCollection
 
@@ -365,16 +366,6 @@ Namespace Foxtable.WinForm
                 Return If(Parent Is Nothing, Text, Parent.FullPath & "\" & Text)
             End Get
         End Property
-    End Class
-
-End Namespace
-
-Namespace Foxtable
-
-    ''' <summary>The name and text of a tree node.</summary>
-    Public Class CustomTreeNodeProperty
-        Public Property Name As String
-        Public Property Text As String
     End Class
 
 End Namespace
