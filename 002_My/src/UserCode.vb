@@ -40,12 +40,12 @@ Public Module UserCode
         GlobalProperties.MainTable = GlobalProperties.Tables("库存")
 
         GlobalProperties.Forms("导航").Open(Int32.MaxValue, Int32.MaxValue)
-        Dim treeview1 As TreeView = CType(GlobalProperties.Forms("导航").Controls("TreeView1"), TreeView)
+        Dim treeview1 As TreeView = GlobalProperties.Forms("导航").Controls("TreeView1")
         Dim NavBar1 As NavBar
         Dim node1 As TreeNode
         Dim radiobutton1 As RadioButton
 
-        NavBar1 = CType(GlobalProperties.Forms("导航").Controls("NavBar1"), NavBar)
+        NavBar1 = GlobalProperties.Forms("导航").Controls("NavBar1")
 
         GlobalProperties.MainTable = GlobalProperties.Tables("库存")
         NavBar1.SelectedIndex = 0
@@ -64,7 +64,7 @@ Public Module UserCode
         ' Inserted at index 0 after BuildTree, so this node always sits above the built category
         ' nodes.
         node1 = treeview1.Nodes.Insert("加载全部记录", "加载全部记录", 0)
-        radiobutton1 = CType(GlobalProperties.Forms("导航").Controls("RadioButton1"), RadioButton)
+        radiobutton1 = GlobalProperties.Forms("导航").Controls("RadioButton1")
         radiobutton1.Checked = True
     End Sub
 
@@ -76,7 +76,7 @@ Public Module UserCode
         GlobalProperties.Forms("导航").Open(Int32.MaxValue, Int32.MaxValue)
 
         GlobalProperties.MainTable = GlobalProperties.Tables("库存")
-        Dim NavBar1 As NavBar = CType(GlobalProperties.Forms("导航").Controls("NavBar1"), NavBar)
+        Dim NavBar1 As NavBar = GlobalProperties.Forms("导航").Controls("NavBar1")
         NavBar1.SelectedIndex = 0
     End Sub
 

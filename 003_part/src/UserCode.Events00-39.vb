@@ -37,8 +37,7 @@ Partial Public Module UserCode
 
 
         Dim chk As WinForm.CheckBox = e.Form.Controls("CheckBox1")
-        Dim tb6 As WinForm.Control = (GlobalProperties.Forms("导航").Controls("TextBox3"))
-        Dim tb61 As WinForm.TextBox = tb6
+        Dim tb61 As WinForm.TextBox = GlobalProperties.Forms("导航").Controls("TextBox3")
 
         Dim rb6 As WinForm.RadioButton = e.Form.Controls("RadioButton6")
         Dim rb7 As WinForm.RadioButton = e.Form.Controls("RadioButton7")

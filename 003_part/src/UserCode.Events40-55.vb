@@ -13,13 +13,13 @@ Partial Public Module UserCode
 		' value is chosen.
 		If e.Sender.Text = "" Then Exit Sub
 		'获得窗体对象
-		Dim textbox001 As Foxtable.WinForm.TextBox = CType(e.Form.Controls("TextBox001"),Foxtable.WinForm.TextBox)
-		Dim textbox002 As Foxtable.WinForm.TextBox = CType(e.Form.Controls("TextBox002"),Foxtable.WinForm.TextBox)
-		Dim textbox003 As Foxtable.WinForm.TextBox = CType(e.Form.Controls("TextBox003"),Foxtable.WinForm.TextBox)
-		Dim textbox04 As Foxtable.WinForm.TextBox = CType(e.Form.Controls("TextBox04"),Foxtable.WinForm.TextBox)
-		Dim textbox05 As Foxtable.WinForm.TextBox = CType(e.Form.Controls("TextBox05"),Foxtable.WinForm.TextBox)
-		Dim DropBox1 As Foxtable.WinForm.DropDownBox = CType(e.Form.Controls("DropBox1"),Foxtable.WinForm.DropDownBox)
-		Dim groupbox2 As Foxtable.WinForm.GroupBox = CType(e.Form.Controls("GroupBox2"),Foxtable.WinForm.GroupBox)
+		Dim textbox001 As Foxtable.WinForm.TextBox = e.Form.Controls("TextBox001")
+		Dim textbox002 As Foxtable.WinForm.TextBox = e.Form.Controls("TextBox002")
+		Dim textbox003 As Foxtable.WinForm.TextBox = e.Form.Controls("TextBox003")
+		Dim textbox04 As Foxtable.WinForm.TextBox = e.Form.Controls("TextBox04")
+		Dim textbox05 As Foxtable.WinForm.TextBox = e.Form.Controls("TextBox05")
+		Dim DropBox1 As Foxtable.WinForm.DropDownBox = e.Form.Controls("DropBox1")
+		Dim groupbox2 As Foxtable.WinForm.GroupBox = e.Form.Controls("GroupBox2")
 		
 		Dim total As Double
 		Dim ba As Double
@@ -49,8 +49,8 @@ Partial Public Module UserCode
 	''' </summary>
 	Public Sub ValueChanged_4106ec48(ByVal e As Foxtable.ControlEventArgs)
 		Dim table As Foxtable.Table = Foxtable.GlobalProperties.Tables("往来帐")
-		Dim combobox4 As Foxtable.WinForm.ComboBox = CType(e.Form.Controls("ComboBox4"),Foxtable.WinForm.ComboBox)
-		Dim textbox2 As Foxtable.WinForm.TextBox = CType(e.Form.Controls("TextBox2"),Foxtable.WinForm.TextBox)
+		Dim combobox4 As Foxtable.WinForm.ComboBox = e.Form.Controls("ComboBox4")
+		Dim textbox2 As Foxtable.WinForm.TextBox = e.Form.Controls("TextBox2")
 		Table.Cols("支票开户行").AllowEdit = True
 		Table.Cols("支票号").AllowEdit = True
 		combobox4.Enabled = True
@@ -60,8 +60,8 @@ Partial Public Module UserCode
 	''' 读取记录后发生
 	''' </summary>
 	Public Sub DataFormat_422f4e9c(ByVal e As Foxtable.BindingEventArgs)
-		Dim label2 As Foxtable.WinForm.Label = CType(Foxtable.GlobalProperties.Forms("打印出入库单").Controls("Label4"),Foxtable.WinForm.Label)
-		Dim label1 As Foxtable.WinForm.Label = CType(Foxtable.GlobalProperties.Forms("打印出入库单").Controls("Label1"),Foxtable.WinForm.Label)
+		Dim label2 As Foxtable.WinForm.Label = Foxtable.GlobalProperties.Forms("打印出入库单").Controls("Label4")
+		Dim label1 As Foxtable.WinForm.Label = Foxtable.GlobalProperties.Forms("打印出入库单").Controls("Label1")
 		' Substring(0,2) reads the first two characters, the slip type, so the label text must be at
 		' least two characters long or this throws. For example, "RK01" gives "RK".
 		If label1.Text.Substring(0,2)= "RK" Then 
@@ -91,7 +91,7 @@ Partial Public Module UserCode
 	''' </summary>
 	Public Sub ValueChanged_441ecaea(ByVal e As Foxtable.ControlEventArgs)
 		'获得当前窗体控件！
-		Dim combobox3 As Foxtable.WinForm.ComboBox = CType(e.Form.Controls("ComboBox3"),Foxtable.WinForm.ComboBox)
+		Dim combobox3 As Foxtable.WinForm.ComboBox = e.Form.Controls("ComboBox3")
 		
 		If combobox3.Value.Contains("/")=False then exit Sub
 		
@@ -120,10 +120,10 @@ Partial Public Module UserCode
 	''' 在单击控件后发生
 	''' </summary>
 	Public Sub Click_4719c584(ByVal e As Foxtable.ControlEventArgs)
-		Dim button1 As Foxtable.WinForm.Button = CType(e.Form.Controls("Button1"),Foxtable.WinForm.Button)
-		Dim button2 As Foxtable.WinForm.Button = CType(e.Form.Controls("Button2"),Foxtable.WinForm.Button)
-		Dim button3 As Foxtable.WinForm.Button = CType(e.Form.Controls("Button3"),Foxtable.WinForm.Button)
-		Dim button4 As Foxtable.WinForm.Button = CType(e.Form.Controls("Button4"),Foxtable.WinForm.Button)
+		Dim button1 As Foxtable.WinForm.Button = e.Form.Controls("Button1")
+		Dim button2 As Foxtable.WinForm.Button = e.Form.Controls("Button2")
+		Dim button3 As Foxtable.WinForm.Button = e.Form.Controls("Button3")
+		Dim button4 As Foxtable.WinForm.Button = e.Form.Controls("Button4")
 		'检测工件，工序和单价是否为空或0，都为“”或0就重新输入
 		Dim Row As Foxtable.Row =  Foxtable.GlobalProperties.Tables("工价标准").Current
 		' The checks run in order, and the first failing one stops the save, so only one message
@@ -179,7 +179,7 @@ Partial Public Module UserCode
 	''' </summary>
 	Public Sub Click_4a3ca4df(ByVal e As Foxtable.ControlEventArgs)
 		
-		Dim textbox2 As Foxtable.WinForm.TextBox = CType(e.Form.Controls("TextBox2"),Foxtable.WinForm.TextBox)
+		Dim textbox2 As Foxtable.WinForm.TextBox = e.Form.Controls("TextBox2")
 		Dim table As Foxtable.Table= Foxtable.GlobalProperties.Tables("工价标准")
 		Dim searchString As String = textbox2.Value
 		' An empty search clears the filter and shows all rows.
@@ -196,7 +196,7 @@ Partial Public Module UserCode
 	''' </summary>
 	Public Sub SelectedIndexChanged_4ab9e7fe(ByVal e As Foxtable.ControlEventArgs)
 		' 获得navbar对象
-		Dim navbar1 As Foxtable.WinForm.NavBar = CType(e.Form.Controls("NavBar1"),Foxtable.WinForm.NavBar)
+		Dim navbar1 As Foxtable.WinForm.NavBar = e.Form.Controls("NavBar1")
 		'关闭窗体
 		For Each _Form As Foxtable.WinForm.Form In Foxtable.GlobalProperties.Forms
 			If _Form.Name <> "菜单" Then
@@ -205,7 +205,7 @@ Partial Public Module UserCode
 		Next
 		Select Case  Navbar1.SelectedPage.ButtonText
 		Case "员工信息维护"
-			Dim Treeview1 As Foxtable.WinForm.TreeView  = CType(e.Form.Controls("TreeView1"),Foxtable.WinForm.Treeview)
+			Dim Treeview1 As Foxtable.WinForm.TreeView  = e.Form.Controls("TreeView1")
 			Foxtable.GlobalProperties.MainTable = Foxtable.GlobalProperties.Tables("员工资料")
 			Foxtable.GlobalProperties.Tables("员工资料").OpenRecordGrid()
 			Foxtable.GlobalProperties.Tables("员工资料").AutoSizeCols(2)
@@ -213,7 +213,7 @@ Partial Public Module UserCode
 			Treeview1.BuildTree("员工资料","部门|姓名","","")
 			Dim node1 As Foxtable.WinForm.TreeNode  = Treeview1.Nodes.insert("加载全部记录","加载全部记录",0)
 		Case "工价标准维护"
-			Dim Treeview2 As Foxtable.WinForm.TreeView  = CType(e.Form.Controls("TreeView2"),Foxtable.WinForm.Treeview)
+			Dim Treeview2 As Foxtable.WinForm.TreeView  = e.Form.Controls("TreeView2")
 			Foxtable.GlobalProperties.MainTable = Foxtable.GlobalProperties.Tables("工价标准")
 			Foxtable.GlobalProperties.Tables("工价标准").OpenRecordGrid()
 			Treeview2.Nodes.Clear()
@@ -222,14 +222,14 @@ Partial Public Module UserCode
 			' 0 so it sits above the built nodes.
 			Dim node2 As Foxtable.WinForm.TreeNode  = Treeview2.Nodes.insert("加载全部记录","加载全部记录",0)
 		Case "员工工作量录入"
-			Dim Treeview3 As Foxtable.WinForm.TreeView  = CType(e.Form.Controls("TreeView3"),Foxtable.WinForm.Treeview)
+			Dim Treeview3 As Foxtable.WinForm.TreeView  = e.Form.Controls("TreeView3")
 			Foxtable.GlobalProperties.MainTable = Foxtable.GlobalProperties.Tables("员工薪资数据")
 			Foxtable.GlobalProperties.Tables("员工薪资数据").OpenRecordGrid()
 			Treeview3.Nodes.Clear()
 			Treeview3.BuildTree("员工薪资数据","姓名","","")
 			Dim node3 As Foxtable.WinForm.TreeNode  = Treeview3.Nodes.insert("加载全部记录","加载全部记录",0)
 		Case "计算员工工资"
-			Dim Treeview5 As Foxtable.WinForm.TreeView  = CType(e.Form.Controls("TreeView5"),Foxtable.WinForm.Treeview)
+			Dim Treeview5 As Foxtable.WinForm.TreeView  = e.Form.Controls("TreeView5")
 			Foxtable.GlobalProperties.MainTable = Foxtable.GlobalProperties.Tables("员工工资")
 			Foxtable.GlobalProperties.Tables("员工工资").AutoSizeCols(2)
 			Foxtable.GlobalProperties.Tables("员工工资").OpenRecordGrid()
@@ -239,7 +239,7 @@ Partial Public Module UserCode
 			Dim node As Foxtable.WinForm.TreeNode  = Treeview5.Nodes.insert("加载全部记录","加载全部记录",0)
 			Foxtable.GlobalProperties.Tables("员工工资.员工薪资数据").AutoSizeCols(2)
 		Case "员工工资查询及统计"
-			Dim Treeview4 As Foxtable.WinForm.TreeView  = CType(e.Form.Controls("TreeView4"),Foxtable.WinForm.Treeview)
+			Dim Treeview4 As Foxtable.WinForm.TreeView  = e.Form.Controls("TreeView4")
 			Foxtable.GlobalProperties.MainTable = Foxtable.GlobalProperties.Tables("员工工资")
 			Foxtable.GlobalProperties.Tables("员工工资").AutoSizeCols(2)
 			Foxtable.GlobalProperties.Tables("员工工资").OpenRecordGrid()
@@ -260,7 +260,7 @@ Partial Public Module UserCode
 				If _Form.Opened Then _Form.Close
 			End If
 		Next
-		Dim Navbar1 As Foxtable.WinForm.NavBar = CType(e.Form.Controls("NavBar1"),Foxtable.WinForm.NavBar)
+		Dim Navbar1 As Foxtable.WinForm.NavBar = e.Form.Controls("NavBar1")
 		select case Navbar1.SelectedPage.ButtonText
 		Case "员工信息维护"
 			Foxtable.GlobalProperties.MainTable = Foxtable.GlobalProperties.Tables("员工资料")
@@ -273,7 +273,7 @@ Partial Public Module UserCode
 			Foxtable.GlobalProperties.Tables("工价标准").AutoSizeCols(2)
 			Foxtable.GlobalProperties.Forms("工件标准维护").Open(Int32.Maxvalue, Int32.Maxvalue)
 		Case "员工工作量录入"
-			Dim Treeview3 As Foxtable.WinForm.TreeView  = CType(e.Form.Controls("TreeView3"),Foxtable.WinForm.Treeview)
+			Dim Treeview3 As Foxtable.WinForm.TreeView  = e.Form.Controls("TreeView3")
 			Foxtable.GlobalProperties.MainTable = Foxtable.GlobalProperties.Tables("员工薪资数据")
 			Foxtable.GlobalProperties.Tables("员工薪资数据").OpenRecordGrid()
 			Treeview3.Nodes.Clear()
@@ -281,7 +281,7 @@ Partial Public Module UserCode
 			Dim node3 As Foxtable.WinForm.TreeNode  = Treeview3.Nodes.insert("加载全部记录","加载全部记录",0)
 			Foxtable.GlobalProperties.Forms("员工工作量").Open(Int32.Maxvalue, Int32.Maxvalue)
 		Case "员工工资查询及统计"
-			Dim Treeview4 As Foxtable.WinForm.TreeView  = CType(e.Form.Controls("TreeView4"),Foxtable.WinForm.Treeview)
+			Dim Treeview4 As Foxtable.WinForm.TreeView  = e.Form.Controls("TreeView4")
 			Foxtable.GlobalProperties.MainTable = Foxtable.GlobalProperties.Tables("员工工资")
 			Foxtable.GlobalProperties.Tables("员工工资").AutoSizeCols(2)
 			Foxtable.GlobalProperties.Tables("员工工资").OpenRecordGrid()
@@ -292,7 +292,7 @@ Partial Public Module UserCode
 			Foxtable.GlobalProperties.Tables("员工工资.员工薪资数据").AutoSizeCols(2)
 			Foxtable.GlobalProperties.Forms("工资统计").Open(Int32.Maxvalue, Int32.Maxvalue)
 		Case "计算员工工资"
-			Dim Treeview5 As Foxtable.WinForm.TreeView  = CType(e.Form.Controls("TreeView5"),Foxtable.WinForm.Treeview)
+			Dim Treeview5 As Foxtable.WinForm.TreeView  = e.Form.Controls("TreeView5")
 			Foxtable.GlobalProperties.MainTable = Foxtable.GlobalProperties.Tables("员工工资")
 			Foxtable.GlobalProperties.Tables("员工工资").AutoSizeCols(2)
 			Foxtable.GlobalProperties.Tables("员工工资").OpenRecordGrid()
@@ -320,10 +320,10 @@ Partial Public Module UserCode
 		'提示保存
 		MessageBox.Show("已经撤销修改!:) ")
 		
-		Dim button1 As Foxtable.WinForm.Button = CType(e.Form.Controls("Button1"),Foxtable.WinForm.Button)
-		Dim button2 As Foxtable.WinForm.Button = CType(e.Form.Controls("Button2"),Foxtable.WinForm.Button)
-		Dim button3 As Foxtable.WinForm.Button = CType(e.Form.Controls("Button3"),Foxtable.WinForm.Button)
-		Dim button4 As Foxtable.WinForm.Button = CType(e.Form.Controls("Button4"),Foxtable.WinForm.Button)
+		Dim button1 As Foxtable.WinForm.Button = e.Form.Controls("Button1")
+		Dim button2 As Foxtable.WinForm.Button = e.Form.Controls("Button2")
+		Dim button3 As Foxtable.WinForm.Button = e.Form.Controls("Button3")
+		Dim button4 As Foxtable.WinForm.Button = e.Form.Controls("Button4")
 		button1.Enabled = True
 		button2.Enabled = True
 		button3.Enabled = True
@@ -333,7 +333,7 @@ Partial Public Module UserCode
 	''' 在窗体加载后发生
 	''' </summary>
 	Public Sub AfterLoad_4bfca8dd(ByVal e As Foxtable.FormEventArgs)
-		Dim listbox1 As Foxtable.WinForm.ListBox = CType(e.Form.Controls("ListBox1"),Foxtable.WinForm.ListBox)    '获取基本物件
+		Dim listbox1 As Foxtable.WinForm.ListBox = e.Form.Controls("ListBox1")    '获取基本物件
 		Dim List As List(Of String) = Foxtable.GlobalProperties.DataTables("员工工资").GetUniqueValues(,"帐期")    '筛选出帐期数据 ,第一个逗号前为筛选条件！
 		Dim D1 As String
 		Dim D As String
@@ -358,8 +358,8 @@ Partial Public Module UserCode
 	''' 在窗体的控件的值发生改变后发生
 	''' </summary>
 	Public Sub ValueChanged_4d3a638c(ByVal e As Foxtable.ControlEventArgs)
-		Dim textbox6 As Foxtable.WinForm.TextBox = CType(e.Form.Controls("TextBox6"),Foxtable.WinForm.TextBox)
-		Dim Textbox5 As Foxtable.WinForm.TextBox = CType(e.Form.Controls("TextBox5"),Foxtable.WinForm.TextBox)
+		Dim textbox6 As Foxtable.WinForm.TextBox = e.Form.Controls("TextBox6")
+		Dim Textbox5 As Foxtable.WinForm.TextBox = e.Form.Controls("TextBox5")
 		' An amount of Nothing leaves the uppercase text as it was.
 		If Textbox5.Value Is Nothing Then exit sub
 		' CUMoney writes the amount in Chinese uppercase money form.
@@ -412,7 +412,7 @@ Partial Public Module UserCode
 	''' 在单击控件后发生
 	''' </summary>
 	Public Sub Click_51edf7fc(ByVal e As Foxtable.ControlEventArgs)
-		Dim textbox3 As Foxtable.WinForm.TextBox = CType(e.Form.Controls("TextBox3"),Foxtable.WinForm.TextBox)
+		Dim textbox3 As Foxtable.WinForm.TextBox = e.Form.Controls("TextBox3")
 		Dim table As Foxtable.Table= Foxtable.GlobalProperties.Tables("员工薪资数据")
 		Dim searchString As String = textbox3.Value
 		If searchString = ""  Then 
@@ -440,10 +440,10 @@ Partial Public Module UserCode
 	''' 在单击控件后发生
 	''' </summary>
 	Public Sub Click_53a51720(ByVal e As Foxtable.ControlEventArgs)
-		Dim button1 As Foxtable.WinForm.Button = CType(e.Form.Controls("Button1"),Foxtable.WinForm.Button)
-		Dim button2 As Foxtable.WinForm.Button = CType(e.Form.Controls("Button2"),Foxtable.WinForm.Button)
-		Dim button3 As Foxtable.WinForm.Button = CType(e.Form.Controls("Button3"),Foxtable.WinForm.Button)
-		Dim button4 As Foxtable.WinForm.Button = CType(e.Form.Controls("Button4"),Foxtable.WinForm.Button)
+		Dim button1 As Foxtable.WinForm.Button = e.Form.Controls("Button1")
+		Dim button2 As Foxtable.WinForm.Button = e.Form.Controls("Button2")
+		Dim button3 As Foxtable.WinForm.Button = e.Form.Controls("Button3")
+		Dim button4 As Foxtable.WinForm.Button = e.Form.Controls("Button4")
 		' The four buttons stay disabled while the new record is pending. The undo handler for
 		' 员工资料 turns them back on after a reject.
 		button1.Enabled = False
@@ -456,7 +456,7 @@ Partial Public Module UserCode
 	''' 在窗体加载后发生
 	''' </summary>
 	Public Sub AfterLoad_55631aa8(ByVal e As Foxtable.FormEventArgs)
-		Dim treeview1 As Foxtable.WinForm.TreeView = CType(e.Form.Controls("TreeView1"),Foxtable.WinForm.TreeView)
+		Dim treeview1 As Foxtable.WinForm.TreeView = e.Form.Controls("TreeView1")
 		Dim NodeType As Foxtable.WinForm.TreeNode  = treeview1.Nodes.Add("地区分类", "地区分类")
 		Dim i As Integer    '设置树的节点索引
 		i = 0

@@ -87,8 +87,7 @@ Partial Public Module UserCode
 	End Sub
 	
 	Public Sub NodeMouseDoubleClick_6877815d(ByVal e As Foxtable.TreeViewEventArgs)
-		Dim TextBox3 As Foxtable.WinForm.Control = Forms("导航").Controls("TextBox3")
-		Dim box3 As Foxtable.WinForm.TextBox = CType(TextBox3, Foxtable.WinForm.TextBox)
+		Dim box3 As Foxtable.WinForm.TextBox = Forms("导航").Controls("TextBox3")
 
 		GlobalProperties.MainTable = Tables("模板汇总")
 		Dim Filter As String
@@ -235,8 +234,7 @@ Partial Public Module UserCode
 	End Sub
 	
 	Public Sub NodeMouseDoubleClick_6fdb79f0(ByVal e As Foxtable.TreeViewEventArgs)
-		Dim TextBox3 As Foxtable.WinForm.Control = Forms("导航").Controls("TextBox3")
-		Dim box3 As Foxtable.WinForm.TextBox = CType(TextBox3, Foxtable.WinForm.TextBox)
+		Dim box3 As Foxtable.WinForm.TextBox = Forms("导航").Controls("TextBox3")
 		Dim FullPath As String
 		Dim array() As String
 		Dim Filter As String = ""

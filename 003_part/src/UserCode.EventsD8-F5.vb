@@ -280,12 +280,10 @@ Partial Public Module UserCode
     Public Sub NodeMouseDoubleClick_e38e2b74(ByVal e As Foxtable.TreeViewEventArgs)
 
         Dim CheckBox1 As Foxtable.WinForm.CheckBox
-        Dim TextBox2 As Foxtable.WinForm.Control
         Dim TextBox As Foxtable.WinForm.TextBox
 
         CheckBox1 = e.Form.Controls("CheckBox1")
-        TextBox2 = Forms("导航").Controls("TextBox3")
-        TextBox = TextBox2
+        TextBox = Forms("导航").Controls("TextBox3")
 
         Dim RadioButton1, RadioButton2 As Foxtable.WinForm.RadioButton
         RadioButton1 = e.Form.Controls("RadioButton1")

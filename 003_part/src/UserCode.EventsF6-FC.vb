@@ -11,8 +11,7 @@ Partial Public Module UserCode
         Dim CheckBox货号 As CheckBox
         CheckBox货号 = form.Controls("CheckBox1")
         Dim form导航 = Global.Foxtable.GlobalProperties.Forms("导航")
-        Dim ctrl As Control = CType(form导航.Controls("TextBox3"), Control)
-        Dim tb条数 As TextBox = CType(ctrl, TextBox)
+        Dim tb条数 As TextBox = form导航.Controls("TextBox3")
         Dim rdbMerchant As RadioButton = form.Controls("RadioButton4")
         Dim rdbOperator As RadioButton = form.Controls("RadioButton5")
         Dim filter_ As String = ""
