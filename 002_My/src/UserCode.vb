@@ -42,7 +42,6 @@ Public Module UserCode
         GlobalProperties.Forms("导航").Open(Int32.MaxValue, Int32.MaxValue)
         Dim treeview1 As TreeView = GlobalProperties.Forms("导航").Controls("TreeView1")
         Dim NavBar1 As NavBar
-        Dim node1 As TreeNode
         Dim radiobutton1 As RadioButton
 
         NavBar1 = GlobalProperties.Forms("导航").Controls("NavBar1")
@@ -63,7 +62,7 @@ Public Module UserCode
 
         ' Inserted at index 0 after BuildTree, so this node always sits above the built category
         ' nodes.
-        node1 = treeview1.Nodes.Insert("加载全部记录", "加载全部记录", 0)
+        treeview1.Nodes.Insert("加载全部记录", "加载全部记录", 0)
         radiobutton1 = GlobalProperties.Forms("导航").Controls("RadioButton1")
         radiobutton1.Checked = True
     End Sub

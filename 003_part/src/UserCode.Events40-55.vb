@@ -211,7 +211,7 @@ Partial Public Module UserCode
 			Foxtable.GlobalProperties.Tables("员工资料").AutoSizeCols(2)
 			Treeview1.Nodes.Clear()
 			Treeview1.BuildTree("员工资料","部门|姓名","","")
-			Dim node1 As Foxtable.WinForm.TreeNode  = Treeview1.Nodes.insert("加载全部记录","加载全部记录",0)
+			Treeview1.Nodes.insert("加载全部记录","加载全部记录",0)
 		Case "工价标准维护"
 			Dim Treeview2 As Foxtable.WinForm.TreeView  = e.Form.Controls("TreeView2")
 			Foxtable.GlobalProperties.MainTable = Foxtable.GlobalProperties.Tables("工价标准")
@@ -220,14 +220,14 @@ Partial Public Module UserCode
 			Treeview2.BuildTree("工价标准","工序|工件","","")
 			' The tree is rebuilt from scratch, and the load-everything node is inserted at index
 			' 0 so it sits above the built nodes.
-			Dim node2 As Foxtable.WinForm.TreeNode  = Treeview2.Nodes.insert("加载全部记录","加载全部记录",0)
+			Treeview2.Nodes.insert("加载全部记录","加载全部记录",0)
 		Case "员工工作量录入"
 			Dim Treeview3 As Foxtable.WinForm.TreeView  = e.Form.Controls("TreeView3")
 			Foxtable.GlobalProperties.MainTable = Foxtable.GlobalProperties.Tables("员工薪资数据")
 			Foxtable.GlobalProperties.Tables("员工薪资数据").OpenRecordGrid()
 			Treeview3.Nodes.Clear()
 			Treeview3.BuildTree("员工薪资数据","姓名","","")
-			Dim node3 As Foxtable.WinForm.TreeNode  = Treeview3.Nodes.insert("加载全部记录","加载全部记录",0)
+			Treeview3.Nodes.insert("加载全部记录","加载全部记录",0)
 		Case "计算员工工资"
 			Dim Treeview5 As Foxtable.WinForm.TreeView  = e.Form.Controls("TreeView5")
 			Foxtable.GlobalProperties.MainTable = Foxtable.GlobalProperties.Tables("员工工资")
@@ -236,7 +236,7 @@ Partial Public Module UserCode
 			Treeview5.Nodes.Clear()
 			'当前表
 			Treeview5.BuildTree("员工工资","部门|员工姓名|帐期","","")
-			Dim node As Foxtable.WinForm.TreeNode  = Treeview5.Nodes.insert("加载全部记录","加载全部记录",0)
+			Treeview5.Nodes.insert("加载全部记录","加载全部记录",0)
 			Foxtable.GlobalProperties.Tables("员工工资.员工薪资数据").AutoSizeCols(2)
 		Case "员工工资查询及统计"
 			Dim Treeview4 As Foxtable.WinForm.TreeView  = e.Form.Controls("TreeView4")
@@ -246,7 +246,7 @@ Partial Public Module UserCode
 			Treeview4.Nodes.Clear()
 			'当前表
 			Treeview4.BuildTree("员工工资","部门|员工姓名|帐期","","")
-			Dim node4 As Foxtable.WinForm.TreeNode  = Treeview4.Nodes.insert("加载全部记录","加载全部记录",0)
+			Treeview4.Nodes.insert("加载全部记录","加载全部记录",0)
 			Foxtable.GlobalProperties.Tables("员工工资.员工薪资数据").AutoSizeCols(2)
 		End Select
 	End Sub
@@ -278,7 +278,7 @@ Partial Public Module UserCode
 			Foxtable.GlobalProperties.Tables("员工薪资数据").OpenRecordGrid()
 			Treeview3.Nodes.Clear()
 			Treeview3.BuildTree("员工薪资数据","姓名","","")
-			Dim node3 As Foxtable.WinForm.TreeNode  = Treeview3.Nodes.insert("加载全部记录","加载全部记录",0)
+			Treeview3.Nodes.insert("加载全部记录","加载全部记录",0)
 			Foxtable.GlobalProperties.Forms("员工工作量").Open(Int32.Maxvalue, Int32.Maxvalue)
 		Case "员工工资查询及统计"
 			Dim Treeview4 As Foxtable.WinForm.TreeView  = e.Form.Controls("TreeView4")
@@ -288,7 +288,7 @@ Partial Public Module UserCode
 			Treeview4.Nodes.Clear()
 			'当前表
 			Treeview4.BuildTree("员工工资","部门|员工姓名|帐期","","")
-			Dim node4 As Foxtable.WinForm.TreeNode  = Treeview4.Nodes.insert("加载全部记录","加载全部记录",0)
+			Treeview4.Nodes.insert("加载全部记录","加载全部记录",0)
 			Foxtable.GlobalProperties.Tables("员工工资.员工薪资数据").AutoSizeCols(2)
 			Foxtable.GlobalProperties.Forms("工资统计").Open(Int32.Maxvalue, Int32.Maxvalue)
 		Case "计算员工工资"
@@ -299,7 +299,7 @@ Partial Public Module UserCode
 			Treeview5.Nodes.Clear()
 			'当前表
 			Treeview5.BuildTree("员工工资","部门|员工姓名|帐期","","")
-			Dim node5 As Foxtable.WinForm.TreeNode  = Treeview5.Nodes.insert("加载全部记录","加载全部记录",0)
+			Treeview5.Nodes.insert("加载全部记录","加载全部记录",0)
 			Foxtable.GlobalProperties.Tables("员工工资.员工薪资数据").AutoSizeCols(2)
 			Foxtable.GlobalProperties.Forms("计算员工工资").Open(Int32.Maxvalue, Int32.Maxvalue)
 		End Select
@@ -492,7 +492,7 @@ Partial Public Module UserCode
 		' This insert must stay after both loops: they step back to the roots with Nodes(0) and
 		' Nodes(1), and putting a node at index 0 any earlier would shift 地区分类 to index 1 and send
 		' the 商家分类 loop back to the wrong root.
-		Dim node As Foxtable.WinForm.TreeNode  = treeview1.Nodes.insert("加载全部记录","加载全部记录",0)
+		treeview1.Nodes.insert("加载全部记录","加载全部记录",0)
 	End Sub
 #End Region
 

@@ -6,7 +6,7 @@ Imports Foxtable.GlobalProperties
 Partial Public Module UserCode
 	
 	Public Sub ValueChanged_568c8d42(ByVal e As Foxtable.ControlEventArgs)
-		Dim a As Integer = Functions.Execute("取工作量",1)
+		Functions.Execute("取工作量",1)
 	End Sub
 	
 	Public Sub Click_59bc7ff4(ByVal e As Foxtable.ControlEventArgs)
@@ -34,7 +34,7 @@ Partial Public Module UserCode
 		TreeView2.BuildTree("出入库汇总", "操作员", "", "")
 		' Inserted at index 0 so the show-all node sits above the operator groups that BuildTree
 		' just made.
-		Dim Node = TreeView2.Nodes.Insert("加载全部记录", "加载全部记录", 0)
+		TreeView2.Nodes.Insert("加载全部记录", "加载全部记录", 0)
 	End Sub
 	
 	
@@ -72,7 +72,7 @@ Partial Public Module UserCode
 		Tables("出入库汇总").OpenRecordGrid(0)
 		TreeView2.Nodes.Clear()
 		TreeView2.BuildTree("往来企业", "地区分类|商家名称", "", "")
-		Dim Node = TreeView2.Nodes.Insert("加载全部记录", "加载全部记录", 0)
+		TreeView2.Nodes.Insert("加载全部记录", "加载全部记录", 0)
 	End Sub
 	
 	Public Sub Click_67f1ebb9(ByVal e As Foxtable.ControlEventArgs)
@@ -286,7 +286,7 @@ Partial Public Module UserCode
 		Tables("出入库汇总").OpenRecordGrid(0)
 		TreeView2.Nodes.Clear()
 		TreeView2.BuildTree("往来企业", "地区分类|商家名称", "", "")
-		Dim Node = TreeView2.Nodes.Insert("加载全部记录", "加载全部记录", 0)
+		TreeView2.Nodes.Insert("加载全部记录", "加载全部记录", 0)
 	End Sub
 	
 	Public Sub AfterLoad_77906b12(ByVal e As Foxtable.FormEventArgs)
@@ -473,7 +473,6 @@ Partial Public Module UserCode
 		Dim Str As String = e.Form.Controls("TextBox1").Text
 		Dim filter As String
 		Dim Nodes As List(Of Foxtable.DataRow)
-		Dim Node As Foxtable.WinForm.TreeNode
 		Dim Row As Foxtable.DataRow
 
 		Dim TreeView1 As Foxtable.WinForm.TreeView = e.Form.Controls("TreeView1")
@@ -489,14 +488,14 @@ Partial Public Module UserCode
 
 		Nodes = GlobalProperties.DataTables("工价标准").Select(filter, "工序 ASC")
 
-		Node = TreeView1.Nodes.Add("临时检索", "临时检索")
+		TreeView1.Nodes.Add("临时检索", "临时检索")
 
 		For Each Row In Nodes
-			Node = TreeView1.Nodes.Add(Row("工序") & "|" & Row("工件") & "|" & Row("工价"), Row("工序") & "|" & Row("工件") & "|" & Row("工价"))
+			TreeView1.Nodes.Add(Row("工序") & "|" & Row("工件") & "|" & Row("工价"), Row("工序") & "|" & Row("工件") & "|" & Row("工价"))
 		Next
 
 		' Inserted at index 0 after the loop, so this node comes before 临时检索 and the rate rows.
-		Node = TreeView1.Nodes.Insert("加载全部记录", "加载全部记录", 0)
+		TreeView1.Nodes.Insert("加载全部记录", "加载全部记录", 0)
 
 	End Sub
 	

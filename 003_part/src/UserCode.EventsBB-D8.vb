@@ -54,7 +54,7 @@ Partial Public Module UserCode
         tree.Nodes.Clear()
         ' The tree is rebuilt grouped by 操作员, and then the load-all node is put first.
         tree.BuildTree("出入库汇总", "操作员", "", "")
-        Dim node As WinForm.TreeNode = tree.Nodes.Insert("加载全部记录", "加载全部记录", 0)
+        tree.Nodes.Insert("加载全部记录", "加载全部记录", 0)
     End Sub
     Public Sub Click_d7586933(ByVal e As Foxtable.ControlEventArgs) '删除按钮单击事件
         Dim m As DialogResult
@@ -121,7 +121,7 @@ Partial Public Module UserCode
         Next
         ' This is inserted at position 0 only after both loops, because it moves the other group
         ' nodes to indexes 1 and 2. The loops refer to them as Nodes(0) and Nodes(1).
-        node = tree.Nodes.Insert("加载全部记录", "加载全部记录", 0)
+        tree.Nodes.Insert("加载全部记录", "加载全部记录", 0)
     End Sub
 
     Public Sub Click_cdb3f99b(ByVal e As Foxtable.ControlEventArgs) '下一记录按钮
@@ -173,7 +173,7 @@ Partial Public Module UserCode
             nodeIndex += 1
             node = tree.Nodes(1)
         Next
-        node = tree.Nodes.Insert("加载全部记录", "加载全部记录", 0)
+        tree.Nodes.Insert("加载全部记录", "加载全部记录", 0)
     End Sub
 
     Public Sub Click_c2e4425c(ByVal e As Foxtable.ControlEventArgs) '根据记录进行检索
@@ -188,11 +188,11 @@ Partial Public Module UserCode
             rangeStr = "货品编码 Like " & searchStr & " Or 货品名称 Like " & searchStr & " Or 货品类型 Like " & searchStr & " Or 存放仓库 Like " & searchStr & " Or 规格型号 Like " & searchStr
         End If
         Dim ret As List(Of DataRow) = GlobalProperties.DataTables("库存").Select(rangeStr, "货品名称 ASC")
-        Dim n As WinForm.TreeNode = tree.Nodes.Add("临时检索", "临时检索")
+        tree.Nodes.Add("临时检索", "临时检索")
         For Each dr As DataRow In ret
             ' Results are added at root level as siblings of 临时检索, not under it. Each node's text
             ' and name are both 货品名称|货品编码.
-            n = tree.Nodes.Add(dr("货品名称") & "|" & dr("货品编码"), dr("货品名称") & "|" & dr("货品编码"))
+            tree.Nodes.Add(dr("货品名称") & "|" & dr("货品编码"), dr("货品名称") & "|" & dr("货品编码"))
         Next
     End Sub
 
@@ -356,7 +356,7 @@ Partial Public Module UserCode
     End Sub
 
     Public Sub SelectedIndexChanged_beca9aa7(ByVal e As Foxtable.ControlEventArgs) '索引改变
-        Dim tmp As Integer = GlobalProperties.Functions.Execute("取工作量", 1)
+        GlobalProperties.Functions.Execute("取工作量", 1)
     End Sub
     Public Sub Click_ceed804e(ByVal e As Foxtable.ControlEventArgs) '出入库主页新建单据
         GlobalProperties.Forms("打印出入库单").Open(Int32.MaxValue, Int32.MaxValue)
@@ -402,7 +402,7 @@ Partial Public Module UserCode
         list2.Items.Clear()
         Dim sum As Double = 0
         Dim t As Foxtable.Table = GlobalProperties.Tables("员工薪资数据")
-        Dim tmp As Integer = GlobalProperties.Functions.Execute("取工作量", 1)
+        GlobalProperties.Functions.Execute("取工作量", 1)
 
         ' Checks run in this order. The first failure shows its message and nothing is saved.
         If t.Current("姓名") = "" Then

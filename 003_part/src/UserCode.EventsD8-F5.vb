@@ -66,12 +66,11 @@ Partial Public Module UserCode
         Dim Rows As List(Of Foxtable.DataRow)
         Rows = DataTables("往来企业").Select(Filter, "商家名称 ASC")
 
-        Dim Node As Foxtable.WinForm.TreeNode
         ' The 临时检索 node always comes first, and one node per company follows, named and shown as
         ' 名称|编码.
-        Node = TreeView.Nodes.Add("临时检索", "临时检索")
+        TreeView.Nodes.Add("临时检索", "临时检索")
         For Each row As Foxtable.DataRow In Rows
-            Node = TreeView.Nodes.Add(row.Item("商家名称") & "|" & row.Item("商家编码"), row.Item("商家名称") & "|" & row.Item("商家编码"))
+            TreeView.Nodes.Add(row.Item("商家名称") & "|" & row.Item("商家编码"), row.Item("商家名称") & "|" & row.Item("商家编码"))
         Next
 
     End Sub
@@ -168,7 +167,6 @@ Partial Public Module UserCode
 
     Public Sub Click_de8f9641(ByVal e As Foxtable.ControlEventArgs)
         Dim TreeView1 As Foxtable.WinForm.TreeView
-        Dim Node As Foxtable.WinForm.TreeNode
 
         TreeView1 = Forms("导航").Controls("TreeView1")
         MainTable = Tables("库存")
@@ -179,7 +177,7 @@ Partial Public Module UserCode
 
         ' The node is found by name in the double-click handler, which clears the filter for it.
         ' Index 0 puts it at the top.
-        Node = TreeView1.Nodes.Insert("加载全部记录", "加载全部记录", 0)
+        TreeView1.Nodes.Insert("加载全部记录", "加载全部记录", 0)
 
     End Sub
 

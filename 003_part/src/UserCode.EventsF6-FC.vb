@@ -73,13 +73,13 @@ Partial Public Module UserCode
         End If
         ' An empty filter selects every employee, sorted by name.
         Dim selRows = GlobalProperties.DataTables("员工资料").Select(filter_, "姓名 ASC")
-        Dim node As TreeNode = tr导航.Nodes.Add("临时检索", "临时检索")
+        tr导航.Nodes.Add("临时检索", "临时检索")
         For Each selRow As DataRow In selRows
-            node = tr导航.Nodes.Add(selRow("姓名") & "|" & selRow("员工编号"), selRow("姓名") & "|" & selRow("员工编号"))
+            tr导航.Nodes.Add(selRow("姓名") & "|" & selRow("员工编号"), selRow("姓名") & "|" & selRow("员工编号"))
 
         Next
         ' This is inserted after the loop at index 0 so it stays above "临时检索".
-        node = tr导航.Nodes.Insert("加载全部记录", "加载全部记录", 0)
+        tr导航.Nodes.Insert("加载全部记录", "加载全部记录", 0)
     End Sub
 
 

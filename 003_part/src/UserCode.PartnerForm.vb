@@ -75,7 +75,7 @@ Partial Public Module UserCode
             ' loops.
             ParentNode = TreeView1.Nodes(1)
         Next
-        ParentNode = TreeView1.Nodes.Insert("加载全部记录", "加载全部记录", 0)
+        TreeView1.Nodes.Insert("加载全部记录", "加载全部记录", 0)
         ComboBox1.Select()
     End Sub
 

@@ -18,7 +18,7 @@ Partial Public Module UserCode
         Dim searchtree As TreeView = e.Form.Controls("TreeView6")
 
         searchtree.Nodes.Clear()
-        Searchnode = searchtree.Nodes.Insert("加载全部记录", "加载全部记录", 0)
+        searchtree.Nodes.Insert("加载全部记录", "加载全部记录", 0)
         Searchnode = searchtree.Nodes(0)
         ' Only the displayed text changes. The node's name stays 加载全部记录, and all matches are added
         ' beneath it.

@@ -61,7 +61,7 @@ Partial Public Module UserCode
                 ParentNode1 = TreeView2.Nodes(0)
             Next
 
-            Dim ParentNode3 As TreeNode = TreeView2.Nodes.Insert("加载全部记录", "加载全部记录", 0)
+            TreeView2.Nodes.Insert("加载全部记录", "加载全部记录", 0)
             Exit Sub
         End If
         ' Only employee nodes carry a bar, so department and root nodes fall through.

@@ -10,7 +10,6 @@ Imports System.Javascript
 
 Partial Public Module UserCode
     Public Sub Click_9521e3d3(ByVal e As Foxtable.ControlEventArgs)
-        Dim AllNode As TreeNode
         Dim NavTree As TreeView = Forms("导航").Controls("TreeView1")
         MainTable = Tables("库存")
         Tables("库存").OpenRecordGrid()
@@ -19,7 +18,7 @@ Partial Public Module UserCode
         NavTree.BuildTree("库存", "存放仓库|货品名称")
         ' Inserted at index 0, so the load-all node sits above the warehouse groups built by
         ' BuildTree.
-        AllNode = NavTree.Nodes.Insert("加载全部记录", "加载全部记录", 0)
+        NavTree.Nodes.Insert("加载全部记录", "加载全部记录", 0)
     End Sub
 
     Public Sub TimerTick_9689201f(ByVal e As Foxtable.FormEventArgs)
