@@ -36,7 +36,6 @@ Partial Public Module UserCode
     Public Sub NodeMouseDoubleClick_05dad636(ByVal e As Foxtable.TreeViewEventArgs)
 
 
-        Dim chk As WinForm.CheckBox = e.Form.Controls("CheckBox1")
         Dim tb61 As WinForm.TextBox = GlobalProperties.Forms("导航").Controls("TextBox3")
 
         Dim rb6 As WinForm.RadioButton = e.Form.Controls("RadioButton6")
@@ -345,8 +344,6 @@ Partial Public Module UserCode
     ''' filter.
     ''' </summary>
     Public Sub NodeMouseDoubleClick_2844c4c5(ByVal e As Foxtable.TreeViewEventArgs)
-        Dim tb1 As WinForm.TextBox = e.Form.Controls("TextBox1")
-
         Dim condition As String = ""
         GlobalProperties.MainTable = GlobalProperties.Tables("员工资料")
         Dim tbl As Table = GlobalProperties.Tables("员工资料")
@@ -397,9 +394,6 @@ Partial Public Module UserCode
     ''' '|' branch below splits it back in that order.
     ''' </summary>
     Public Sub NodeMouseDoubleClick_2a5e3663(ByVal e As Foxtable.TreeViewEventArgs)
-        Dim tv1 As WinForm.TreeView = e.Form.Controls("TreeView1")
-        Dim tn0 As WinForm.TreeNode = tv1.Nodes(0)
-
         If e.Node.Name = "加载全部记录" Then
             Dim tr As WinForm.TreeView = e.Form.Controls("TreeView1")
             tr.Nodes.Clear()
@@ -433,9 +427,6 @@ Partial Public Module UserCode
                 tn1 = tr.Nodes(1)
             Next
         ElseIf e.Node.Name.Contains("|") Then
-            Dim changefrom As WinForm.DropDownBox = GlobalProperties.Forms("员工工作量").Controls("DropBox2")
-            Dim textboxnew As WinForm.TextBox = GlobalProperties.Forms("员工工作量").Controls("TextBox4")
-            Dim textboxold As WinForm.TextBox = GlobalProperties.Forms("员工工作量").Controls("TextBox5")
             ' Example: "车削|轴|1.5" gives 工序 车削, 工件 轴 and 工价 1.5. A value that contains '|' itself
             ' would shift the fields.
             Dim str1() As String = e.Node.Name.Split(New Char() {"|"c})

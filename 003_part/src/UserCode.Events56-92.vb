@@ -157,7 +157,6 @@ Partial Public Module UserCode
 
 					If GlobalProperties.Forms("模板操作").Opened = True Then
 						Dim fBox3 As Foxtable.WinForm.DropDownBox = GlobalProperties.Forms("模板操作").Controls("DropBox1")
-						Dim Mcu4 As Foxtable.WinForm.ComboBox = GlobalProperties.Forms("模板操作").Controls("ComboBox1")
 						Dim box8 As Foxtable.WinForm.TextBox = GlobalProperties.Forms("模板操作").Controls("TextBox8")
 						fBox3.Text = child("商家名称")
 						box8.Value = child("商家编码")
@@ -303,11 +302,7 @@ Partial Public Module UserCode
 			End If
 		Next
 		
-		Dim t As DateTime
-		t = DateTime.Today()
 		Dim b As DateTime
-		Dim c As String
-		c = t1 = Format(t.Year,"0000") & Format(t.Month,"00")
 		' This adds the two months before and after this month, using a four-digit year plus a
 		' two-digit month, so month 3 becomes "03".
 		For i As Integer = -2 To 2

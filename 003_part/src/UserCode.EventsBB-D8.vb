@@ -206,7 +206,6 @@ Partial Public Module UserCode
         Dim label3 As WinForm.Label = e.Form.Controls("Label9")
         Dim combo1 As WinForm.ComboBox = e.Form.Controls("ComboBox1")
         Dim combo2 As WinForm.ComboBox = e.Form.Controls("ComboBox2")
-        Dim num As WinForm.NumericComboBox = e.Form.Controls("NumericComboBox2")
         ' Both combos are re-enabled first, so switching from 计时 back to 计件 unlocks them.
         combo1.Enabled = True
         combo2.Enabled = True
@@ -389,18 +388,11 @@ Partial Public Module UserCode
 
     Public Sub Click_ccd29ab3(ByVal e As Foxtable.ControlEventArgs) '保存单击事件
         '获取全部的绑定控件
-        Dim label10 As WinForm.Label = e.Form.Controls("Label10")
-        Dim label11 As WinForm.Label = e.Form.Controls("Label11")
         Dim drop As WinForm.DropDownBox = e.Form.Controls("DropBox1")
-        Dim list1 As WinForm.ListBox = e.Form.Controls("ListBox1")
         Dim list2 As WinForm.ListBox = e.Form.Controls("ListBox2")
-        Dim group As WinForm.GroupBox = e.Form.Controls("GroupBox3")
-        Dim textcount As WinForm.TextBox = e.Form.Controls("TextBox6")
-        Dim textname As WinForm.TextBox = e.Form.Controls("TextBox1")
         ' With no DropBox1 value, the handler exits before list2 is cleared or any check runs.
         If drop.Value = "" Then Exit Sub
         list2.Items.Clear()
-        Dim sum As Double = 0
         Dim t As Foxtable.Table = GlobalProperties.Tables("员工薪资数据")
         GlobalProperties.Functions.Execute("取工作量", 1)
 

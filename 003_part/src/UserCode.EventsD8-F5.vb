@@ -128,10 +128,8 @@ Partial Public Module UserCode
     End Sub
 
     Public Sub ValueChanged_dd866961(ByVal e As Foxtable.ControlEventArgs)
-        Dim ComboBox As Foxtable.WinForm.ComboBox
         Dim DropDownBox1 As Foxtable.WinForm.DropDownBox
         Dim TextBox As Foxtable.WinForm.TextBox
-        ComboBox = e.Form.Controls("ComboBox1")
         DropDownBox1 = e.Form.Controls("DropBox1")
         TextBox = e.Form.Controls("TextBox8")
 

@@ -8,8 +8,6 @@ Partial Public Module UserCode
 
     Public Sub NodeMouseDoubleClick_f6b42629(ByVal e As Foxtable.TreeViewEventArgs) '请勿修改或删除本行
         Dim form = e.Form
-        Dim CheckBox货号 As CheckBox
-        CheckBox货号 = form.Controls("CheckBox1")
         Dim form导航 = Global.Foxtable.GlobalProperties.Forms("导航")
         Dim tb条数 As TextBox = form导航.Controls("TextBox3")
         Dim rdbMerchant As RadioButton = form.Controls("RadioButton4")

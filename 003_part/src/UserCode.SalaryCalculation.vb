@@ -18,16 +18,8 @@ Partial Public Module UserCode
     Public Sub Click_b0e9e68e(ByVal e As Foxtable.ControlEventArgs)
         '"e" 代表触发此事件的对象,有关 "e" 的更多信息请查看帮助文档。
 
-        Dim a1(2) As Double
-        a1(0) = 0
-        a1(1) = 0
-        a1(2) = 0
-        Dim a As Double() = a1
-        Dim b1(2) As Integer
-        b1(0) = 0
-        b1(1) = 0
-        b1(2) = 0
-        Dim b As Integer() = b1
+        Dim a(2) As Double
+        Dim b(2) As Integer
         Dim i As Integer = 0
         Dim PayTest As String
         Dim ProgBar As ProgressBar = e.Form.Controls("ProgressBar1")

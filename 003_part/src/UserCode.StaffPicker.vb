@@ -42,12 +42,10 @@ Partial Public Module UserCode
         Dim ProductRows As List(Of DataRow)
         Dim TreeView1 As TreeView = e.Form.Controls("TreeView1")
 
-        Dim ParentNode As TreeNode = TreeView1.Nodes(0)
         ' Rebuilds the same tree from scratch and puts the load-all node back on top.
         If e.Node.Name = "加载全部记录" Then
-            Dim TreeView2 As TreeView = e.Form.Controls("TreeView1")
-            TreeView2.Nodes.Clear()
-            Dim ParentNode1 As TreeNode = TreeView2.Nodes.Add("部门", "部门")
+            TreeView1.Nodes.Clear()
+            Dim ParentNode1 As TreeNode = TreeView1.Nodes.Add("部门", "部门")
             Dim TreeIndex As Integer = 0
             Dim DepartList As List(Of String) = DataTables("员工资料").GetUniqueValues("", "部门")
             For Each DepartNODE As String In DepartList
@@ -58,10 +56,10 @@ Partial Public Module UserCode
                     ParentNode1.Nodes.Add(DepartItemNODE("姓名") & "|" & DepartItemNODE("员工编号"))
                 Next
                 TreeIndex = TreeIndex + 1
-                ParentNode1 = TreeView2.Nodes(0)
+                ParentNode1 = TreeView1.Nodes(0)
             Next
 
-            TreeView2.Nodes.Insert("加载全部记录", "加载全部记录", 0)
+            TreeView1.Nodes.Insert("加载全部记录", "加载全部记录", 0)
             Exit Sub
         End If
         ' Only employee nodes carry a bar, so department and root nodes fall through.

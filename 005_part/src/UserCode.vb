@@ -34,8 +34,6 @@ Public Module UserCode
         Dim LBYG As Foxtable.WinForm.ListBox = GlobalProperties.Forms("员工工作量").Controls("ListBox1")
         Dim LBSJ As Foxtable.WinForm.ListBox = GlobalProperties.Forms("员工工作量").Controls("ListBox2")
         Dim GB As Foxtable.WinForm.GroupBox = GlobalProperties.Forms("员工工作量").Controls("GroupBox3")
-        Dim TB_JE As Foxtable.WinForm.TextBox = GlobalProperties.Forms("员工工作量").Controls("TextBox6")
-        Dim TB_TEST As Foxtable.WinForm.TextBox = GlobalProperties.Forms("员工工作量").Controls("TextBox1")
         Dim r As Foxtable.Row
         r = GlobalProperties.Tables("员工薪资数据").Current
         Dim I As Integer = 0
@@ -55,7 +53,6 @@ Public Module UserCode
         Dim sql As String
         Dim GB_TEXT As String
         sql = "[员工编码] = '" & r("员工编码") & "' And [帐期]='" & LBYG.SelectedValue & "'"
-        Dim TB_1 As Foxtable.Table = GlobalProperties.Tables("员工薪资数据")
         DRS = GlobalProperties.DataTables("员工薪资数据").Select(sql)
         For Each DR In DRS
             LBSJ.Items.Add(DR("工件") & "|" & DR("工序") & "|" & DR("工价") & "|" & DR("数量"))
@@ -70,7 +67,6 @@ Public Module UserCode
         LB_MAX.Text = "大写:" & CUMoney(ZE)
         Dim dr2 As Foxtable.DataRow = GlobalProperties.DataTables("员工资料").Find("员工编号= '" & r("员工编码") & "'", "", 0)
         TBJSFS.Value = dr2("计薪方式")
-        TB_1 = Nothing
         I += 1
         Return I
     End Function
