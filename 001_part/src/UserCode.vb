@@ -14,8 +14,8 @@ Public Module UserCode
             If Row("工序") = "" Or e.NewValue = "" Then Exit Sub
             ' Single quotes are doubled so a value containing an apostrophe cannot end the filter
             ' string early.
-            Dim cancel As DataRow = DataTables("工价标准").Find("工件= '" & Replace(e.NewValue & "", "'", "''") & "' And 工序='" & Replace(Row("工序") & "", "'", "''") & "'", "", 0)
-            If cancel IsNot Nothing Then
+            Dim duplicate As DataRow = DataTables("工价标准").Find("工件= '" & Replace(e.NewValue & "", "'", "''") & "' And 工序='" & Replace(Row("工序") & "", "'", "''") & "'", "", 0)
+            If duplicate IsNot Nothing Then
                 MessageBox.Show("输入的工序工件重复!" & "|" & Row("工序") & "-" & e.NewValue)
                 ' The cell keeps its old value.
                 e.Cancel = True
@@ -25,8 +25,8 @@ Public Module UserCode
 
         If e.DataCol.Name = "工序" Then
             If Row("工件") = "" Or e.NewValue = "" Then Exit Sub
-            Dim cancel As DataRow = DataTables("工价标准").Find("工序= '" & Replace(e.NewValue & "", "'", "''") & "' And 工件='" & Replace(Row("工件") & "", "'", "''") & "'", "", 0)
-            If cancel IsNot Nothing Then
+            Dim duplicate As DataRow = DataTables("工价标准").Find("工序= '" & Replace(e.NewValue & "", "'", "''") & "' And 工件='" & Replace(Row("工件") & "", "'", "''") & "'", "", 0)
+            If duplicate IsNot Nothing Then
                 MessageBox.Show("输入的工序工件重复!" & "|" & e.NewValue & "-" & Row("工件"))
                 e.Cancel = True
                 Exit Sub

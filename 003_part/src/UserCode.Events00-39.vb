@@ -36,7 +36,7 @@ Partial Public Module UserCode
     Public Sub NodeMouseDoubleClick_05dad636(ByVal e As Foxtable.TreeViewEventArgs)
 
 
-        Dim tb61 As WinForm.TextBox = GlobalProperties.Forms("导航").Controls("TextBox3")
+        Dim tb3 As WinForm.TextBox = GlobalProperties.Forms("导航").Controls("TextBox3")
 
         Dim rb6 As WinForm.RadioButton = e.Form.Controls("RadioButton6")
         Dim rb7 As WinForm.RadioButton = e.Form.Controls("RadioButton7")
@@ -68,7 +68,7 @@ Partial Public Module UserCode
         End If
 
         tbl.Filter = condition
-        tb61.Value = ("本次查询表中共有" & tbl.Rows.Count & "条记录")
+        tb3.Value = ("本次查询表中共有" & tbl.Rows.Count & "条记录")
         tbl = Nothing
 
 
@@ -545,8 +545,8 @@ Partial Public Module UserCode
     ''' wildcards, matched against any of five columns. Example: O'Neil becomes '*O''Neil*'.
     ''' </summary>
     Public Sub Click_36561144(ByVal e As Foxtable.ControlEventArgs)
-        Dim tb6 As WinForm.TextBox = e.Form.Controls("TextBox5")
-        Dim sss As String = tb6.Value
+        Dim tb5 As WinForm.TextBox = e.Form.Controls("TextBox5")
+        Dim sss As String = tb5.Value
 
         Dim yuangong As Table = GlobalProperties.Tables("员工工资")
         If sss = "" Then
@@ -589,8 +589,8 @@ Partial Public Module UserCode
             kc.Filter = "货品编码 Like " & sss & " Or 货品名称 Like " & sss & " Or 规格型号 Like " & sss & " Or 货品类型 Like " & sss & " Or 存放仓库 Like " & sss & ""
 
         End If
-        Dim tb6 As WinForm.TextBox = e.Form.Controls("TextBox3")
-        tb6.Value = ("本次查询表中共有" & kc.Rows.Count & "条记录")
+        Dim tb3 As WinForm.TextBox = e.Form.Controls("TextBox3")
+        tb3.Value = ("本次查询表中共有" & kc.Rows.Count & "条记录")
 
 
     End Sub

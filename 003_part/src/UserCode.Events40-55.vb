@@ -60,17 +60,17 @@ Partial Public Module UserCode
 	''' 读取记录后发生
 	''' </summary>
 	Public Sub DataFormat_422f4e9c(ByVal e As Foxtable.BindingEventArgs)
-		Dim label2 As Foxtable.WinForm.Label = Foxtable.GlobalProperties.Forms("打印出入库单").Controls("Label4")
+		Dim label4 As Foxtable.WinForm.Label = Foxtable.GlobalProperties.Forms("打印出入库单").Controls("Label4")
 		Dim label1 As Foxtable.WinForm.Label = Foxtable.GlobalProperties.Forms("打印出入库单").Controls("Label1")
 		' Substring(0,2) reads the first two characters, the slip type, so the label text must be at
 		' least two characters long or this throws. For example, "RK01" gives "RK".
 		If label1.Text.Substring(0,2)= "RK" Then 
-			label2.Text = "入 库 单"
+			label4.Text = "入 库 单"
 			MessageBox.Show ("入库单" & label1.Text.Substring(0,2))
 		End If
 		 
 		If label1.Text.Substring(0,2)= "CK" Then 
-			label2.Text = "出 库 单"
+			label4.Text = "出 库 单"
 			MessageBox.Show ("出库单" & label1.Text.Substring(0,2))
 		End If
 		
@@ -79,9 +79,9 @@ Partial Public Module UserCode
 	''' 在单击控件后发生
 	''' </summary>
 	Public Sub Click_424d1151(ByVal e As Foxtable.ControlEventArgs)
-		Dim err As DialogResult = MessageBox.Show("确认是否真的要删除?","提示",MessageBoxButtons.YesNo,MessageBoxIcon.Question)
+		Dim result As DialogResult = MessageBox.Show("确认是否真的要删除?","提示",MessageBoxButtons.YesNo,MessageBoxIcon.Question)
 		' Only a Yes answer deletes the current detail row. Any other answer leaves it as it is.
-		If err = DialogResult.Yes Then 
+		If result = DialogResult.Yes Then 
 		    Foxtable.GlobalProperties.Tables("模板汇总.模板明细").Current.Delete()
 		    MessageBox.Show("该记录删除完毕?")
 		End If
@@ -387,9 +387,9 @@ Partial Public Module UserCode
 	''' 在单击控件后发生
 	''' </summary>
 	Public Sub Click_4fa8c4dd(ByVal e As Foxtable.ControlEventArgs)
-		Dim err As DialogResult = MessageBox.Show("确认是否真的要删除?","提示",MessageBoxButtons.YesNo,MessageBoxIcon.Question)
+		Dim result As DialogResult = MessageBox.Show("确认是否真的要删除?","提示",MessageBoxButtons.YesNo,MessageBoxIcon.Question)
 		' Only a Yes answer deletes the current summary row.
-		If err = DialogResult.Yes Then 
+		If result = DialogResult.Yes Then 
 		    Foxtable.GlobalProperties.Tables("模板汇总").Current.Delete()
 		End If
 	End Sub

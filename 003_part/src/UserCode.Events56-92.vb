@@ -156,9 +156,9 @@ Partial Public Module UserCode
 					End If
 
 					If GlobalProperties.Forms("模板操作").Opened = True Then
-						Dim fBox3 As Foxtable.WinForm.DropDownBox = GlobalProperties.Forms("模板操作").Controls("DropBox1")
+						Dim DropBox1 As Foxtable.WinForm.DropDownBox = GlobalProperties.Forms("模板操作").Controls("DropBox1")
 						Dim box8 As Foxtable.WinForm.TextBox = GlobalProperties.Forms("模板操作").Controls("TextBox8")
-						fBox3.Text = child("商家名称")
+						DropBox1.Text = child("商家名称")
 						box8.Value = child("商家编码")
 
 					End If
@@ -214,9 +214,9 @@ Partial Public Module UserCode
 				End If
 
 				If GlobalProperties.Forms("模板操作").Opened = True Then
-					Dim fBox3 As Foxtable.WinForm.DropDownBox = GlobalProperties.Forms("模板操作").Controls("DropBox1")
+					Dim DropBox1 As Foxtable.WinForm.DropDownBox = GlobalProperties.Forms("模板操作").Controls("DropBox1")
 					Dim box8 As Foxtable.WinForm.TextBox = GlobalProperties.Forms("模板操作").Controls("TextBox8")
-					fBox3.Text = child("商家名称")
+					DropBox1.Text = child("商家名称")
 					box8.Value = child("商家编码")
 
 				End If
@@ -467,7 +467,7 @@ Partial Public Module UserCode
 	Public Sub Click_8cee34d6(ByVal e As Foxtable.ControlEventArgs)
 		Dim Str As String = e.Form.Controls("TextBox1").Text
 		Dim filter As String
-		Dim Nodes As List(Of Foxtable.DataRow)
+		Dim RateRows As List(Of Foxtable.DataRow)
 		Dim Row As Foxtable.DataRow
 
 		Dim TreeView1 As Foxtable.WinForm.TreeView = e.Form.Controls("TreeView1")
@@ -481,11 +481,11 @@ Partial Public Module UserCode
 			filter = "工件 Like " + Str + " Or 工序 Like " & Str
 		End If
 
-		Nodes = GlobalProperties.DataTables("工价标准").Select(filter, "工序 ASC")
+		RateRows = GlobalProperties.DataTables("工价标准").Select(filter, "工序 ASC")
 
 		TreeView1.Nodes.Add("临时检索", "临时检索")
 
-		For Each Row In Nodes
+		For Each Row In RateRows
 			TreeView1.Nodes.Add(Row("工序") & "|" & Row("工件") & "|" & Row("工价"), Row("工序") & "|" & Row("工件") & "|" & Row("工价"))
 		Next
 
@@ -517,8 +517,8 @@ Partial Public Module UserCode
 	End Sub
 	
 	Public Sub TimerTick_92450001(ByVal e As Foxtable.FormEventArgs)
-		Dim Labe12 As Foxtable.WinForm.Label = e.Form.Controls("Label12")
-		Labe12.Text = DateTime.Now()
+		Dim Label12 As Foxtable.WinForm.Label = e.Form.Controls("Label12")
+		Label12.Text = DateTime.Now()
 	End Sub
 	
 	Public Sub Click_92c06cc2(ByVal e As Foxtable.ControlEventArgs)

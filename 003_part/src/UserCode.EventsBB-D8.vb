@@ -199,11 +199,11 @@ Partial Public Module UserCode
     '计件，计时发生更变时
     Public Sub ValueChanged_bbc50000(ByVal e As Foxtable.ControlEventArgs)
         Dim text2 As WinForm.TextBox = e.Form.Controls("TextBox2")
-        Dim label0 As WinForm.Label = e.Form.Controls("Label4")
-        Dim label1 As WinForm.Label = e.Form.Controls("Label5")
-        Dim label2 As WinForm.Label = e.Form.Controls("Label6")
+        Dim Label4 As WinForm.Label = e.Form.Controls("Label4")
+        Dim Label5 As WinForm.Label = e.Form.Controls("Label5")
+        Dim Label6 As WinForm.Label = e.Form.Controls("Label6")
         Dim text1 As WinForm.TextBox = e.Form.Controls("TextBox1")
-        Dim label3 As WinForm.Label = e.Form.Controls("Label9")
+        Dim Label9 As WinForm.Label = e.Form.Controls("Label9")
         Dim combo1 As WinForm.ComboBox = e.Form.Controls("ComboBox1")
         Dim combo2 As WinForm.ComboBox = e.Form.Controls("ComboBox2")
         ' Both combos are re-enabled first, so switching from 计时 back to 计件 unlocks them.
@@ -211,14 +211,14 @@ Partial Public Module UserCode
         combo2.Enabled = True
         Select Case text2.Value
             Case "计件"
-                label0.Text = "工件:"
-                label1.Text = "工序:"
-                label2.Text = "工价:"
-                label3.Text = "数量:"
+                Label4.Text = "工件:"
+                Label5.Text = "工序:"
+                Label6.Text = "工价:"
+                Label9.Text = "数量:"
             Case "计时"
-                label0.Text = ""
-                label1.Text = ""
-                label2.Text = "小时工资:"
+                Label4.Text = ""
+                Label5.Text = ""
+                Label6.Text = "小时工资:"
                 ' Hourly entries fill 工件 and 工序 with "计时" so that the save checks for empty 工件 and
                 ' 工序 still pass while both combo boxes are disabled.
                 Dim row As Row = GlobalProperties.Tables("员工薪资数据").Current
@@ -226,7 +226,7 @@ Partial Public Module UserCode
                 row("工序") = "计时"
                 combo1.Enabled = False
                 combo2.Enabled = False
-                label3.Text = "工时:"
+                Label9.Text = "工时:"
                 Dim emp As DataRow = GlobalProperties.DataTables("员工资料").Find("员工编号 = '" & text1.Value & "'", "", 0)
                 ' If no employee matches, 工价 keeps its previous value.
                 If Not emp Is Nothing Then

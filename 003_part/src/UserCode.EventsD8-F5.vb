@@ -6,14 +6,14 @@ Partial Public Module UserCode
 
     Public Sub AfterLoad_d8f3f291(ByVal e As Foxtable.FormEventArgs)
         Dim myLabel1, myLabel2, myLabel3 As Foxtable.WinForm.Label
-        Dim TextBox47, TextBox48, TextBox49 As Foxtable.WinForm.Label
+        Dim Label9, Label19, Label17 As Foxtable.WinForm.Label
         Dim Total As Double
         myLabel1 = e.Form.Controls("Label1")
         myLabel2 = e.Form.Controls("Label3")
         myLabel3 = e.Form.Controls("Label7")
-        TextBox47 = e.Form.Controls("Label9")
-        TextBox48 = e.Form.Controls("Label19")
-        TextBox49 = e.Form.Controls("Label17")
+        Label9 = e.Form.Controls("Label9")
+        Label19 = e.Form.Controls("Label19")
+        Label17 = e.Form.Controls("Label17")
         Dim FeiYong As String
 
         For Each row As Foxtable.Row In Tables("往来帐").Rows.ToArray()
@@ -22,7 +22,7 @@ Partial Public Module UserCode
             If FeiYong.Contains("FY") = False Then
 
                 myLabel2.Text = row.Item("商家名称")
-                TextBox47.Text = row.Item("关联工单")
+                Label9.Text = row.Item("关联工单")
                 myLabel3.Text = Now
 
                 ' For any other 金额类别 the voucher title keeps its previous text.
@@ -38,8 +38,8 @@ Partial Public Module UserCode
         Total = Tables("往来帐").Compute("Sum(金额)")
 
         ' With a total of 1234.5 this gives "1234.50  元".
-        TextBox48.Text = Format(Total, "0.00") & "  元"
-        TextBox49.Text = CUMoney(Total)
+        Label19.Text = Format(Total, "0.00") & "  元"
+        Label17.Text = CUMoney(Total)
 
     End Sub
 

@@ -21,7 +21,7 @@ Partial Public Module UserCode
         Dim a(2) As Double
         Dim b(2) As Integer
         Dim i As Integer = 0
-        Dim PayTest As String
+        Dim PayItem As String
         Dim ProgBar As ProgressBar = e.Form.Controls("ProgressBar1")
         Dim ListBox2 As ListBox = e.Form.Controls("ListBox2")
         Dim StaffList As List(Of Foxtable.DataRow) = DataTables("员工资料").Select("")
@@ -45,9 +45,9 @@ Partial Public Module UserCode
                 Case "计件", "计时"
                     Dim Salary As Double = 0
                     If StaffDatarow("计薪方式") = "计件" Then
-                        PayTest = "计件工资"
+                        PayItem = "计件工资"
                     Else
-                        PayTest = "计时工资"
+                        PayItem = "计时工资"
                     End If
                     Dim salaryTable As List(Of DataRow) = DataTables("员工薪资数据").Select("[员工编码]='" & StaffDatarow("员工编号") & "' AND [帐期]='" & ListBox1.SelectedValue & "'")
                     For Each SalaryDatarow As DataRow In salaryTable
@@ -57,17 +57,17 @@ Partial Public Module UserCode
                         Salary = Salary + SalaryDatarow("数量") * SalaryDatarow("工价")
                     Next
                     Dim PayDataRow As DataRow
-                    Dim PayTestString As String = "员工编码 = '" & StaffDatarow("员工编号") & "' AND 帐期='" & ListBox1.SelectedValue & "' AND 项目='" & PayTest & "'"
+                    Dim PayFilter As String = "员工编码 = '" & StaffDatarow("员工编号") & "' AND 帐期='" & ListBox1.SelectedValue & "' AND 项目='" & PayItem & "'"
                     ' Matching on employee, period and item makes a rerun overwrite the existing
                     ' row instead of adding a second one.
-                    PayDataRow = DataTables("员工工资").Find(PayTestString)
+                    PayDataRow = DataTables("员工工资").Find(PayFilter)
                     If PayDataRow Is Nothing Then
                         PayDataRow = DataTables("员工工资").AddNew
                     End If
                     PayDataRow("员工编码") = StaffDatarow("员工编号")
                     PayDataRow("员工姓名") = StaffDatarow("姓名")
                     PayDataRow("帐期") = ListBox1.SelectedValue
-                    PayDataRow("项目") = PayTest
+                    PayDataRow("项目") = PayItem
                     PayDataRow("部门") = StaffDatarow("部门")
                     PayDataRow("金额") = Salary
                     PayDataRow("日期") = System.DateTime.Now
@@ -80,8 +80,8 @@ Partial Public Module UserCode
                     End If
                 Case "包月"
 
-                    Dim PayTestString As String = "员工编码 = '" & StaffDatarow("员工编号") & "' AND 帐期='" & ListBox1.SelectedValue & "' AND 项目='包月工资'"
-                    Dim PayDataRow As DataRow = DataTables("员工工资").Find(PayTestString)
+                    Dim PayFilter As String = "员工编码 = '" & StaffDatarow("员工编号") & "' AND 帐期='" & ListBox1.SelectedValue & "' AND 项目='包月工资'"
+                    Dim PayDataRow As DataRow = DataTables("员工工资").Find(PayFilter)
                     If PayDataRow Is Nothing Then
                         PayDataRow = DataTables("员工工资").AddNew
                     End If

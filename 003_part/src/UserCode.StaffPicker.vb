@@ -39,24 +39,24 @@ Partial Public Module UserCode
     Public Sub NodeMouseDoubleClick_aecea840(ByVal e As Foxtable.TreeViewEventArgs)
         '"e" 代表触发此事件的对象,有关 "e" 的更多信息请查看帮助文档。
 
-        Dim ProductRows As List(Of DataRow)
+        Dim StaffRows As List(Of DataRow)
         Dim TreeView1 As TreeView = e.Form.Controls("TreeView1")
 
         ' Rebuilds the same tree from scratch and puts the load-all node back on top.
         If e.Node.Name = "加载全部记录" Then
             TreeView1.Nodes.Clear()
-            Dim ParentNode1 As TreeNode = TreeView1.Nodes.Add("部门", "部门")
+            Dim ParentNode As TreeNode = TreeView1.Nodes.Add("部门", "部门")
             Dim TreeIndex As Integer = 0
             Dim DepartList As List(Of String) = DataTables("员工资料").GetUniqueValues("", "部门")
-            For Each DepartNODE As String In DepartList
-                ParentNode1.Nodes.Add(DepartNODE)
-                ParentNode1 = ParentNode1.Nodes(TreeIndex)
-                ProductRows = DataTables("员工资料").Select("部门='" & Replace(DepartNODE, "'", "''") & "'", "部门 ASC")
-                For Each DepartItemNODE As DataRow In ProductRows
-                    ParentNode1.Nodes.Add(DepartItemNODE("姓名") & "|" & DepartItemNODE("员工编号"))
+            For Each DepartNode As String In DepartList
+                ParentNode.Nodes.Add(DepartNode)
+                ParentNode = ParentNode.Nodes(TreeIndex)
+                StaffRows = DataTables("员工资料").Select("部门='" & Replace(DepartNode, "'", "''") & "'", "部门 ASC")
+                For Each StaffRow As DataRow In StaffRows
+                    ParentNode.Nodes.Add(StaffRow("姓名") & "|" & StaffRow("员工编号"))
                 Next
                 TreeIndex = TreeIndex + 1
-                ParentNode1 = TreeView1.Nodes(0)
+                ParentNode = TreeView1.Nodes(0)
             Next
 
             TreeView1.Nodes.Insert("加载全部记录", "加载全部记录", 0)
